@@ -246,6 +246,45 @@ Partial Public Class Form1
 
     End Sub
 
+    Private Sub BtnLoopGo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If cT_Bereit And Not loop_gestartet Then
+            ' Keeps what BtnLoopStop_Click puts back at the end of the loop.
+            loop_bilderanzahl = txtLoop(0).Text
+            loop_Wartezeit = txtLoop(1).Text
+            For i = 3 To 7
+                txtArray1_old(i) = txtArray1(i).Text
+            Next
+            Zwangspause_save = txtZwangspause.Text
+            loop_gestartet = True
+            loop_beendet = False
+            btnLoopStop.Enabled = True
+            Timer1.Start()
+        End If
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        Timer1.Stop()
+        ' One run per picture, as the Auslösen button fires it; Stop sets loop_beendet.
+        Do
+            btnAuslösen.PerformClick()
+            If loop_beendet Then Exit Do
+            txtLoop(0).Text -= 1
+            For k = 0 To SZeit_Zeilen
+                txtArray1(k + 3).Text = Szeit(k + 3) + SZPluswerte(k)
+                Szeit(k + 3) = txtArray1(k + 3).Text
+            Next
+            If txtLoop(0).Text <= 0 Then
+                BtnLoopStop_Click(btnLoopStop, e)
+                Exit Do
+            End If
+            For s = CInt(txtLoop(1).Text) To 1 Step -1
+                lblLoop(2).Text = s
+                Wait(1000)
+                If loop_beendet Then Exit Do
+            Next
+        Loop
+    End Sub
+
 
     Private Sub TxtSZPlus_Handler(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim txtsz As TextBox = DirectCast(sender, TextBox)
