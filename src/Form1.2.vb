@@ -151,6 +151,7 @@ Partial Public Class Form1
             redostep = 1
             btnRedo.Enabled = False
             Call UndoSave()
+            undochange = False
             btnUndo.Enabled = True
         End If
 

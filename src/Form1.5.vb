@@ -225,8 +225,8 @@ Partial Public Class Form1
             Vnum(IndexOfSender) = CShort(numUpDownArray(IndexOfSender).SelectedIndex)
             'Undo Vergleich neu:
             If OldValue(IndexOfSender) <> Vnum(IndexOfSender) Then
-                ' undochange is only raised in these handlers and never cleared, so one differing
-                ' value keeps the flag set.
+                ' undochange is raised in these handlers and cleared once AllesSenden has saved
+                ' the undo step.
                 undochange = True
             End If
         End If

@@ -162,7 +162,7 @@ Partial Public Class Form1
                     txtArray2(i).Text = CDbl(txtArray2(i).Text) - 1
                 Case Else
             End Select 'KeyData
-            Ozeit(i) = CInt(txtArray3(i).Text)
+            If (e.KeyData = Keys.Up Or e.KeyData = Keys.Down) And IsNumeric(txtArray2(i).Text) Then Ozeit(i) = CInt(txtArray2(i).Text)
         End If
     End Sub
     '--------------------------------------------------------------------------------------------------

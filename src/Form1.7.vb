@@ -104,10 +104,8 @@ Partial Public Class Form1
                         Next
 
                     End If
-                ' Only reached when Delta is 0.
-                Case Else
-                    Ozehn(i) = txtArray3(i).Text
             End Select
+            Ozehn(i) = txtArray3(i).Text
         End If
 
     End Sub
@@ -494,7 +492,6 @@ Partial Public Class Form1
                             If i = 9 Then TimerVentleer9.Stop()
 
                             CheckTimer()
-                            IntLeer = False
                             Exit Sub
                         End If
                     End If
@@ -513,9 +510,9 @@ Partial Public Class Form1
                         Somecolor(i) = ColorDialog1.Color
 
                         For vzz = 0 To Zeilen
-                            ' Only rows whose selection equals this valve index take the new
-                            ' colour, and only if Vcbox(i) is set.
-                            If numUpDownArray(vzz).SelectedIndex = i And Vcbox(i) Then
+                            ' Only ticked rows whose selection equals this valve index take the
+                            ' new colour.
+                            If numUpDownArray(vzz).SelectedIndex = i And Vcbox(vzz) Then
                                 numUpDownArray(vzz).BackColor = Somecolor(i)
                             End If
                         Next

@@ -100,6 +100,7 @@ Partial Public Class Form1
     Private Sub CheckTimer()
         If Not TimerVentleer0.Enabled And Not TimerVentleer1.Enabled And Not TimerVentleer2.Enabled And Not TimerVentleer3.Enabled And Not TimerVentleer4.Enabled And Not TimerVentleer5.Enabled _
     And Not TimerVentleer6.Enabled And Not TimerVentleer7.Enabled And Not TimerVentleer8.Enabled And Not TimerVentleer9.Enabled Then
+            IntLeer = False
             Buttons_Grey()
             ' The combined button keeps its green while Ausl_U_Fotosetup is on, so an idle state
             ' still shows that mode.

@@ -55,13 +55,13 @@ Partial Public Class Form1
     Private Sub UndoWrite()
 
         Try
-            txtLoop(0).Text = CStr(undowert(undonummer, 1))
-            txtLoop(1).Text = CStr(undowert(undonummer, 2))
-            txtSZPlus(0).Text = CStr(undowert(undonummer, 3))
-            txtSZPlus(1).Text = CStr(undowert(undonummer, 4))
-            txtSZPlus(2).Text = CStr(undowert(undonummer, 5))
-            txtSZPlus(3).Text = CStr(undowert(undonummer, 6))
-            txtSZPlus(4).Text = CStr(undowert(undonummer, 7))
+            Loopwerte(0) = CShort(undowert(undonummer, 1))
+            Loopwerte(1) = CShort(undowert(undonummer, 2))
+            SZPluswerte(0) = CShort(undowert(undonummer, 3))
+            SZPluswerte(1) = CShort(undowert(undonummer, 4))
+            SZPluswerte(2) = CShort(undowert(undonummer, 5))
+            SZPluswerte(3) = CShort(undowert(undonummer, 6))
+            SZPluswerte(4) = CShort(undowert(undonummer, 7))
 
             For r = 0 To 14
                 Vnum(r) = CShort(undowert(undonummer, 100 + r))
@@ -351,7 +351,6 @@ Partial Public Class Form1
                 .InitialDirectory = Pfad,
                 .Filter = "Textfile (*.txt)|*.txt"
                 }
-            filename = Path.GetFileName(saveFile1.FileName)
             If saveFile1.ShowDialog() = DialogResult.OK Then
                 Pfad = Path.GetDirectoryName(saveFile1.FileName)
                 filename = Path.GetFileName(saveFile1.FileName)

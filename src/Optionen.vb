@@ -1,6 +1,6 @@
 Public Class Optionen
     ''' <summary>
-    ''' Holds the row count shown when the dialog was built, so OK can detect a change. Form1 stores
+    ''' Holds the row count shown when the dialog opens, so OK can detect a change. Form1 stores
     ''' rows zero-based, so a stored 5 shows as 6.
     ''' </summary>
     Dim nudZeilen As Int16 = Form1.Zeilen_visible + 1
@@ -16,6 +16,7 @@ Public Class Optionen
         txb_WaitbeforeTrigger.BackColor = Color.White
 
         nud_Zeilen.Value = Form1.Zeilen_visible + 1
+        nudZeilen = nud_Zeilen.Value
         txb_Kameralag.Text = Form1.Kameralag
         txb_WaitbeforeTrigger.Text = Form1.Startverzoegerung
 
