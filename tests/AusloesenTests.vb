@@ -1,8 +1,4 @@
 Public Class AusloesenTests
-    Private Shared Function Box(f As Form, name As String) As TextBox
-        Return Ctl(Of TextBox)(f, name)
-    End Function
-
     Private Shared Sub LogAn(f As Form)
         Ctl(Of CheckBox)(f, "ckbLOG").Checked = True
     End Sub

@@ -1,10 +1,6 @@
 Imports System.IO
 
 Public Class DateiTests
-    Private Shared Function Box(f As Form, name As String) As TextBox
-        Return Ctl(Of TextBox)(f, name)
-    End Function
-
     <Fact>
     Sub Start_auf_frischem_Ordner_legt_Setup_Log_und_Demo_an()
         Mit(Sub(f)

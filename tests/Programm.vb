@@ -34,6 +34,10 @@ Module Programm
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
+    Public Function Box(f As Form, name As String) As TextBox
+        Return Ctl(Of TextBox)(f, name)
+    End Function
+
     Public Sub Klick(f As Form, name As String)
         Ctl(Of Button)(f, name).PerformClick()
         Application.DoEvents()

@@ -1,8 +1,4 @@
 Public Class ZeilenTests
-    Private Shared Function Box(f As Form, name As String) As TextBox
-        Return Ctl(Of TextBox)(f, name)
-    End Function
-
     Private Shared Sub Speichern(f As Form)
         Menue(f, "SpeichernToolStripMenuItem").PerformClick()
     End Sub
