@@ -439,7 +439,7 @@ Partial Public Class Form1
                             ElseIf CDbl(Me.txtArray1(k).Text) >= 100 And CDbl(Me.txtArray1(k).Text) < 1000 Then
                                 oStreamWriter.Write("  " & Me.txtArray1(k).Text & vbTab)
                             ElseIf CDbl(Me.txtArray1(k).Text) >= 1000 Then
-                                oStreamWriter.Write(" " & Me.txtArray1(k).Text)
+                                oStreamWriter.Write(" " & Me.txtArray1(k).Text & vbTab)
                             End If
 
                             ' The second column is written only when the selected item is numeric.

@@ -11,6 +11,9 @@ Public Class AusloesenTests
                 Assert.Single(Logeintraege())
                 Assert.StartsWith("1" & vbTab, Logeintraege()(0))
                 Assert.Equal("100", Logstart(Logeintraege()(0), "1"))
+                ' Starts from 1000 up keep their own column, as the shorter ones do.
+                Assert.Contains("10" & vbTab & " 1000" & vbTab & vbTab, Logeintraege()(0))
+                Assert.Equal("1300", Logstart(Logeintraege()(0), Texte(58)))
                 Assert.Equal("2", Box(f, "txtboxLOG").Text)
                 Assert.True(Ctl(Of Button)(f, "Auslösen").Enabled)
 
