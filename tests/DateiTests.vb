@@ -13,6 +13,8 @@ Public Class DateiTests
                 Assert.Equal(Texte(70), Menue(f, "DateiToolStripMenuItem").Text)
                 Assert.Equal(Texte(77), Menue(f, "OptionenToolStripMenuItem").Text)
                 Assert.Equal(Texte(1), Ctl(Of Label)(f, "lblZeile21").Text)
+                Dim kopf = Ctl(Of Label)(f, "lblZeile25")
+                Assert.InRange(TextRenderer.MeasureText(kopf.Text, kopf.Font).Width, 0, kopf.Width)
                 Assert.True(Box(f, "Startzeit12").Visible)
                 Assert.False(Box(f, "Startzeit13").Visible)
             End Sub, frisch:=True)
