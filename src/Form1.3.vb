@@ -305,8 +305,8 @@ Partial Public Class Form1
             .Size = New System.Drawing.Size(SizeX(6), SizeY(2))
             .Location = New Point(Startpos(10) + Startpos(5), posY_Last)
             .Font = New Font(Schriftart1, Schriftgroesse1 - 6, FontStyle.Regular)
-            .Text = "-------"
         End With
+        Hilfszeiten()
 
         With txtZwangspause
             .Size = New System.Drawing.Size(SizeX(4), SizeY(5))

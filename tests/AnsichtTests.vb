@@ -6,6 +6,7 @@ Public Class AnsichtTests
                 Menue(f, "FullHDToolStripMenuItem").PerformClick()
                 Assert.Equal(985, f.Width)
                 Assert.Equal(12 * 36 + 200, f.Height)
+                Assert.Equal("1/4", Ctl(Of Label)(f, "lblHilfszeiten").Text)
                 Menue(f, "FullHDToolStripMenuItem").PerformClick()
                 Assert.Equal(1480, f.Width)
 

@@ -30,6 +30,7 @@ Public Class DateiTests
                 Assert.Equal("100", Box(f, "Startzeit0").Text)
                 Assert.Equal("100", Setupwert(Texte(6), 0, 2))
                 Assert.Contains(Texte(46), f.Nachrichten.Text)
+                Assert.Equal("1/4", Ctl(Of Label)(f, "lblHilfszeiten").Text)
             End Sub, frisch:=True)
     End Sub
 
