@@ -495,7 +495,7 @@ Partial Public Class Form1
         '     Identifiziert NUP und txtbox
         Dim TxtArray As TextBox = CType(sender, TextBox)
         ' Validates typed start times. It sets a default for non-numeric text, clamps to 0..9999,
-        ' then refreshes Szeit, the label and the undo flag.
+        ' then refreshes Szeit, the label, the undo flag and the flash span.
         Dim IndexOfSender As Integer = -1
 
         For i As Integer = LBound(txtArray1) To UBound(txtArray1)
@@ -539,6 +539,7 @@ Partial Public Class Form1
                 txtArray1(IndexOfSender).BackColor = Farbe_Blitz
                 txtArray3(IndexOfSender).BackColor = Farbe_Blitz
             End If
+            Hilfszeiten()
         End If
     End Sub
 

@@ -93,6 +93,12 @@ Public Class ZeilenTests
                 async.PerformClick()
                 Klick(f, "VSZplus12")
                 Assert.Equal({"1311", "1311", "1311"}, {Box(f, "Startzeit10").Text, Box(f, "Startzeit11").Text, Box(f, "Startzeit12").Text})
+
+                ' A typed camera start sets the flash span (1500 - 1311) that Bulb Sync takes off the camera time.
+                Tippe(Box(f, "Startzeit12"), "1500")
+                Assert.Equal("1/5", Ctl(Of Label)(f, "lblHilfszeiten").Text)
+                Menue(f, "DatenToolStripMenuItem").PerformClick()
+                Assert.Contains(vbCrLf & (1500 - 50 - 189) & ",29,15,1,5", f.Nachrichten.Text)
             End Sub, frisch:=True)
     End Sub
 
