@@ -421,6 +421,7 @@ Partial Public Class Form1
                     If Szeit(i) < 0 Then
                         Szeit(i) = 0
                     End If
+                    Oeffzeit_anzeigen(i)
                 Next
             End If
 
@@ -605,6 +606,7 @@ Partial Public Class Form1
                             If numUpDownArray(i).SelectedIndex > (TricklerVentile - 2) Then
                                 txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) + 1)
                                 Szeit(i) = CInt(txtArray1(i).Text)
+                                Oeffzeit_anzeigen(i)
                             End If
                         Next
                     End If
@@ -624,6 +626,7 @@ Partial Public Class Form1
                             If numUpDownArray(i).SelectedIndex > (TricklerVentile - 2) Then
                                 txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) - 1)
                                 Szeit(i) = CInt(txtArray1(i).Text)
+                                Oeffzeit_anzeigen(i)
                             End If
                         Next
                     End If
@@ -671,6 +674,7 @@ Partial Public Class Form1
                                     ' Linked rows get the same wheel step as the edited row.
                                     CountUpDown(e, txtArray1(i), addLooptxt, 1)
                                     Szeit(i) = CInt(txtArray1(i).Text)
+                                    Oeffzeit_anzeigen(i)
                                 End If
                             Next
                         End If
@@ -718,6 +722,7 @@ Partial Public Class Form1
                     If numUpDownArray(i).SelectedIndex > (TricklerVentile - 2) Then
                         txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) + prefillbutton)
                         Szeit(i) = CInt(txtArray1(i).Text)
+                        Oeffzeit_anzeigen(i)
                     End If
                 Next
             End If

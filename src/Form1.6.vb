@@ -356,7 +356,7 @@ Partial Public Class Form1
                     End If
                 Case Else
             End Select
-
+            Oeffzeit_anzeigen(i)
         End If
     End Sub
 

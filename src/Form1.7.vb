@@ -63,6 +63,7 @@ Partial Public Class Form1
                                 End If
                                 Ozehn(j) = txtArray3(j).Text
                                 Szeit(j) = txtArray1(j).Text
+                                Oeffzeit_anzeigen(j)
 
                             End If
                         Next
@@ -99,6 +100,7 @@ Partial Public Class Form1
                                 End If
                                 Ozehn(j) = txtArray3(j).Text
                                 Szeit(j) = txtArray1(j).Text
+                                Oeffzeit_anzeigen(j)
 
                             End If
                         Next
@@ -106,6 +108,7 @@ Partial Public Class Form1
                     End If
             End Select
             Ozehn(i) = txtArray3(i).Text
+            Oeffzeit_anzeigen(i)
         End If
 
     End Sub

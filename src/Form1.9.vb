@@ -597,10 +597,23 @@ Partial Public Class Form1
                 txtArray1(d).Text = CStr(minimi)
                 txtArray3(d).Text = CStr(minio)
                 Szeit(d) = CInt(txtArray1(d).Text) : Ozehn(d) = CInt(txtArray3(d).Text)
+                Oeffzeit_anzeigen(d)
             End If
 
         Next
     End Sub      ' zusätzliche Ventile im 3nd
+
+    ''' <summary>
+    ''' Shows a row's sum as the Leave handlers do: start plus opening time while the opening box
+    ''' is shown, else the start time alone.
+    ''' </summary>
+    Private Sub Oeffzeit_anzeigen(ByVal i As Integer)
+        If txtArray2(i).Visible = True Then
+            lblArray(i).Text = CStr(Szeit(i) + Ozeit(i))
+        Else
+            lblArray(i).Text = CStr(Szeit(i))
+        End If
+    End Sub
 
     Private Sub ASyncToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ASyncToolStripMenuItem.Click
         If ASyncToolStripMenuItem.Checked Then HSyncToolStripMenuItem.Checked = False ' Sync Ventile aufheben

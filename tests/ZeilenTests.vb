@@ -68,10 +68,11 @@ Public Class ZeilenTests
                 Assert.Equal("999", fein.Text)
                 Speichern(f)
                 Assert.Equal("999", Setupwert(Texte(6), 0, 4))
+                Dim summe = Ctl(Of Label)(f, "lblOeffzeit0")
                 Ereignis(fein, "MouseWheel", Maus(MouseButtons.None, 120))
-                Assert.Equal({"0", "82"}, {fein.Text, oeff.Text})
+                Assert.Equal({"0", "82", "184"}, {fein.Text, oeff.Text, summe.Text})
                 Ereignis(fein, "KeyDown", Taste(Keys.Down))
-                Assert.Equal({"999", "81"}, {fein.Text, oeff.Text})
+                Assert.Equal({"999", "81", "183"}, {fein.Text, oeff.Text, summe.Text})
                 Speichern(f)
                 Assert.Equal({"102", "81", "999"}, {Setupwert(Texte(6), 0, 2), Setupwert(Texte(6), 0, 3), Setupwert(Texte(6), 0, 4)})
             End Sub, frisch:=True)
@@ -90,9 +91,11 @@ Public Class ZeilenTests
                 ' Row 12 is the camera, rows 10 and 11 the flashes.
                 Ereignis(Box(f, "Startzeit12"), "KeyDown", Taste(Keys.Up))
                 Assert.Equal({"1301", "1301", "1301"}, {Box(f, "Startzeit10").Text, Box(f, "Startzeit11").Text, Box(f, "Startzeit12").Text})
+                Assert.Equal("1301", Ctl(Of Label)(f, "lblOeffzeit10").Text)
                 async.PerformClick()
                 Klick(f, "VSZplus12")
                 Assert.Equal({"1311", "1311", "1311"}, {Box(f, "Startzeit10").Text, Box(f, "Startzeit11").Text, Box(f, "Startzeit12").Text})
+                Assert.Equal("1311", Ctl(Of Label)(f, "lblOeffzeit11").Text)
 
                 ' A typed camera start sets the flash span (1500 - 1311) that Bulb Sync takes off the camera time.
                 Tippe(Box(f, "Startzeit12"), "1500")
