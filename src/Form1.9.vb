@@ -553,8 +553,9 @@ Partial Public Class Form1
         Directory.SetCurrentDirectory(CStr(verzeichnis))
         Optionen.ShowDialog()
 
-        ' The window is only resized when the options dialog changed the number of rows.
-        If Zeilenchange Then Resize_Application()
+        ' The window is only resized when the options dialog changed the number of rows. Either way the
+        ' flash span and Kameralag_save follow the camera lag from the dialog.
+        If Zeilenchange Then Resize_Application() Else Hilfszeiten()
     End Sub      ' Optionen (Form1)
 
     Private Sub COMPortToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles COMPortToolStripMenuItem.Click

@@ -12,6 +12,11 @@ Public Class OptionenTests
     Sub Zeilen_Kameralag_und_Startverzoegerung_werden_uebernommen()
         Mit(Sub(f)
                 Dim hoehe = f.Height
+                ' Bulb Sync takes the new lag and the flash span (1300 - 1100) off the camera time, also with the rows unchanged.
+                Menue(f, "ASyncToolStripMenuItem").PerformClick()
+                Optionen(f, Sub(d) Tippe(Ctl(Of TextBox)(d, "txb_Kameralag"), "100"))
+                Menue(f, "DatenToolStripMenuItem").PerformClick()
+                Assert.Contains(vbCrLf & (1300 - 100 - 200) & ",29,15,1,5", f.Nachrichten.Text)
                 IO.File.Copy(Datei("save", Texte(6)), Datei("save", "dreizehn.txt"))
                 Optionen(f, Sub(d)
                                 Assert.Equal(Texte(85), Ctl(Of Label)(d, "lbl_Zeilen").Text)
