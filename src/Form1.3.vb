@@ -35,7 +35,12 @@ Partial Public Class Form1
                 ' 100, factor 1, height 25, x 2 gives y = 150.
                 .Location = New Point(Startpos(2), posY + (x * posY_Faktor(1) * .Height))
                 .SelectionLength = 0
-                .BackColor = Somecolor(Vnum(x))
+                ' Unchecked valves keep the background colour, as Werte_zuweisen sets it.
+                If Vcbox(x) = True Then
+                    .BackColor = Somecolor(Vnum(x))
+                Else
+                    .BackColor = Farbe_Hintergrund
+                End If
                 If x > Zeilen_visible Then
                     .Visible = False
                 Else
@@ -250,6 +255,7 @@ Partial Public Class Form1
             lblLoop(3).Visible = False
         Else
             With lblLoop(3)
+                .Visible = True
                 .Font = New Font(Schriftart1, Schriftgroesse3, FontStyle.Regular)
                 .Size = New System.Drawing.Size(SizeX(8), SizeY(2))
                 .Location = New Point(posX_Loop(0), posY + posY_Loop(1))

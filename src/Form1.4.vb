@@ -558,7 +558,7 @@ Partial Public Class Form1
                 txtArray3(i).BackColor = Farbe_Blitz
             End If
             '_______ Öffnungszeit und Zehntel bei Ventil  --------------
-            If numUpDownArray(i).SelectedIndex < TricklerVentile - 3 Then
+            If numUpDownArray(i).SelectedIndex <= TricklerVentile - 3 Then
                 txtArray2(i).Visible = True
             End If
             '______ LabelArray mit addierten Zeiten abhängig von Sichtbarkeit der Zeiten--------------

@@ -44,6 +44,7 @@ Public Class DateiTests
                 Tippe(Box(f, "Loop0"), "5")
                 Ctl(Of RichTextBox)(f, "Kommentarfeld").Text = "Notiz"
                 Menue(f, "HSyncToolStripMenuItem").PerformClick()
+                Klick(f, "ckbVentil2")
                 DateiWaehlen(Datei("save", "probe.txt"))
                 Menue(f, "SpeichernAlslToolStripMenuItem").PerformClick()
                 ' A colour of its own for valve 1, as a colour choice leaves it in the file.
@@ -63,6 +64,8 @@ Public Class DateiTests
                 Assert.Equal("340", Ctl(Of Label)(f, "lblOeffzeit1").Text)
                 Assert.Equal(Color.Red.ToArgb(), Ctl(Of Button)(f, "VleerArray0").BackColor.ToArgb())
                 Assert.Equal(Color.Red.ToArgb(), Ctl(Of ComboBox)(f, "numUDVentil0").BackColor.ToArgb())
+                ' An unticked valve keeps the background colour through the relayout.
+                Assert.Equal(Color.LightSteelBlue.ToArgb(), Ctl(Of ComboBox)(f, "numUDVentil2").BackColor.ToArgb())
                 Assert.True(Menue(f, "HSyncToolStripMenuItem").Checked)
                 Assert.Equal("Notiz", Ctl(Of RichTextBox)(f, "Kommentarfeld").Text.Trim())
                 Assert.EndsWith("probe.txt", f.Text)
