@@ -248,7 +248,7 @@ Partial Public Class Form1
             ' filename is resolved relative to Pfad.
             Directory.SetCurrentDirectory(Pfad)
             If filename IsNot Nothing Then
-                Dim datei As New StreamReader(filename)
+                Using datei As New StreamReader(filename)
                 ' Fields are read one per line in a fixed order. A missing or added line shifts
                 ' every later value, and any failed conversion falls through to a new setup.
                 FullHD = CBool(datei.ReadLine)
@@ -306,6 +306,7 @@ Partial Public Class Form1
                 ' final part of the file.
                 Kommentar.Rtf = datei.ReadToEnd
                 datei.Close()
+                End Using
 
                 Nachrichten.AppendText(vbCrLf & linie(22) & " " & filename)
                 ' This runs only after every field has been read.

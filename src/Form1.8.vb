@@ -399,7 +399,7 @@ Partial Public Class Form1
             Try
 
                 Dim oStream As New FileStream(logdatei, FileMode.Append)
-                Dim oStreamWriter As New StreamWriter(oStream)
+                Using oStreamWriter As New StreamWriter(oStream)
 
                 oStreamWriter.WriteLine(linie(40) & " " & txtboxLOG.Text & vbTab & vbTab & DateTime.Now.ToString("G"))
                 oStreamWriter.WriteLine(linie(34) & " " & filename)
@@ -487,6 +487,7 @@ Partial Public Class Form1
                 oStreamWriter.WriteLine("___________________________________")
 
                 oStreamWriter.Close()
+                End Using
             Catch ex As Exception
                 Nachrichten.Text = linie(44)
             End Try

@@ -333,7 +333,7 @@ Partial Public Class Form1
                 Nachrichten.AppendText(vbCrLf & linie(48))
                 Nachrichten.AppendText(vbCrLf & linie(49))
             Finally
-                myStream.Close()
+                If myStream IsNot Nothing Then myStream.Close()
             End Try
 
         End If

@@ -343,9 +343,10 @@ Start_Loop:     For Each s As String In My.Computer.Ports.SerialPortNames
 
                 ' Receiver runs on the port's own thread and can consume the reply before
                 ' ReadExisting above sees it. A non-empty PufferString therefore also counts as an
-                ' answer.
-                If Not PufferString = Nothing Then
+                ' answer. An answering port stays open and ends the scan.
+                If Not PufferString = Nothing Or ComPortName = s Then
                     ComPortName = s
+                    Exit For
                 Else : COMPort.Close()
                 End If
 

@@ -76,6 +76,14 @@ Public Class DateiTests
                 Menue(f, "SetupÖffnenToolStripMenuItem").PerformClick()
                 Assert.Contains(Texte(48), f.Nachrichten.Text)
                 Assert.Contains(Texte(49), f.Nachrichten.Text)
+
+                ' A file that can't be opened gives the same error lines.
+                f.Nachrichten.Clear()
+                Using sperre As New FileStream(Datei("save", "probe.txt"), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                    DateiWaehlen(Datei("save", "probe.txt"))
+                    Menue(f, "SetupÖffnenToolStripMenuItem").PerformClick()
+                End Using
+                Assert.Contains(Texte(48), f.Nachrichten.Text)
             End Sub, frisch:=True)
     End Sub
 
