@@ -625,6 +625,8 @@ Partial Public Class Form1
                         For i As Integer = 0 To 14
                             If numUpDownArray(i).SelectedIndex > (TricklerVentile - 2) Then
                                 txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) - 1)
+                                ' Linked rows stop at 0, as on the minus button.
+                                If CDbl(txtArray1(i).Text) < 0 Then txtArray1(i).Text = CStr(0)
                                 Szeit(i) = CInt(txtArray1(i).Text)
                                 Oeffzeit_anzeigen(i)
                             End If
@@ -655,11 +657,11 @@ Partial Public Class Form1
         If IndexOfSender >= 0 Then
             Dim addLooptxt As String = ""
             If IsNumeric(txtArray1(IndexOfSender).Text) Then
-                Select Case txtArray1(IndexOfSender).Text
-                    Case CStr(txtArray1(IndexOfSender).Text = "")
+                Select Case True
+                    Case txtArray1(IndexOfSender).Text = ""
                         txtArray1(IndexOfSender).Text = CStr(1)
                         Exit Sub
-                    Case CStr(CDbl(txtArray1(IndexOfSender).Text) < 0)
+                    Case CDbl(txtArray1(IndexOfSender).Text) < 0
                         txtArray1(IndexOfSender).Text = "0"
                         Exit Sub
                     Case Else

@@ -68,7 +68,7 @@ Partial Public Class Form1
     Private Sub TxtAddition_Mousewheel(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim UP_Down As String = ""
         If IsNumeric(txtAddition.Text) = True Then
-            Select Case txtAddition.Text
+            Select Case True
                 Case txtAddition.Text = ""
                     txtAddition.Text = CStr(1)
                 Case txtAddition.Text < 0
@@ -80,8 +80,8 @@ Partial Public Class Form1
     End Sub
     Private Sub TxtAddition_leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' The numeric check runs first so CDbl cannot fail. After leaving, the box always holds 1
-        ' or more.
-        If Not IsNumeric(txtAddition.Text) Then txtAddition.Text = "10"
+        ' or more, within the Short range that the minus and plus buttons convert it to.
+        If Not IsNumeric(txtAddition.Text) OrElse CDbl(txtAddition.Text) > Short.MaxValue Then txtAddition.Text = "10"
         If CDbl(txtAddition.Text) < 1 Then txtAddition.Text = "1"
         txtAddition.BackColor = Farbe_Textbox
         txtAddition.ForeColor = Farbe_Vordergrund
@@ -178,7 +178,7 @@ Partial Public Class Form1
         If i >= 0 Then
             Dim UP_Down As String = ""
             If IsNumeric(txtArray2(i).Text) = True Then
-                Select Case txtArray2(i).Text
+                Select Case True
                     Case txtArray2(i).Text = ""
                         txtArray2(i).Text = CStr(1)
                     Case txtArray2(i).Text < 0
@@ -210,7 +210,8 @@ Partial Public Class Form1
                 Exit For
             End If
         Next
-        Ozeit(i) = CInt(txtArray2(i).Text)
+        ' Text that is no number leaves the stored opening time.
+        If i >= 0 AndAlso IsNumeric(txtArray2(i).Text) Then Ozeit(i) = CInt(txtArray2(i).Text)
         ' Nothing is sent while ExtLeer is set.
         If Not ExtLeer And i >= 0 Then
             ' Fields are joined by sk. The time field combines offset and fine step, e.g. Ozeit 5
@@ -337,8 +338,9 @@ Partial Public Class Form1
                     Else
                         txtArray2(i).Text = CDbl(txtArray2(i).Text) - 1
                     End If
-                    If CDbl(txtArray1(i).Text) < 0 Then txtArray1(i).Text = CStr(0)
-                    If CDbl(txtArray2(i).Text) < 0 Then txtArray2(i).Text = CStr(0)
+                    ' With nothing to borrow, the whole-unit box and the fine box stay at 0.
+                    If CDbl(txtArray1(i).Text) < 0 Then txtArray1(i).Text = CStr(0) : txtArray3(i).Text = CStr(0)
+                    If CDbl(txtArray2(i).Text) < 0 Then txtArray2(i).Text = CStr(0) : txtArray3(i).Text = CStr(0)
                     Szeit(i) = CInt(txtArray1(i).Text)
                     Ozeit(i) = CInt(txtArray2(i).Text)
                     Ozehn(i) = CInt(txtArray3(i).Text)

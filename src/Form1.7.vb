@@ -36,9 +36,10 @@ Partial Public Class Form1
 
                         If numUpDownArray(i).SelectedIndex < 10 Then txtArray2(i).Text = txtArray2(i).Text - 1
 
-                        ' Neither upper part goes below 0.
-                        If txtArray1(i).Text < 0 Then txtArray1(i).Text = 0
-                        If txtArray2(i).Text < 0 Then txtArray2(i).Text = 0
+                        ' Neither upper part goes below 0; with nothing to borrow the low part
+                        ' stays at 0 too.
+                        If txtArray1(i).Text < 0 Then txtArray1(i).Text = 0 : txtArray3(i).Text = 0
+                        If txtArray2(i).Text < 0 Then txtArray2(i).Text = 0 : txtArray3(i).Text = 0
                         Szeit(i) = txtArray1(i).Text
                         Ozeit(i) = txtArray2(i).Text
 
@@ -148,7 +149,7 @@ Partial Public Class Form1
             Dim Dummymessage As String = ""
             If IsNumeric(txtLoop(i).Text) Then
 
-                Select Case txtLoop(i).Text
+                Select Case True
 
                     Case txtLoop(i).Text = ""
                         txtLoop(i).Text = "1"

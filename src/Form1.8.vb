@@ -180,7 +180,7 @@ Partial Public Class Form1
 
         If IsNumeric(txtZwangspause.Text) Then
 
-            Select Case txtZwangspause.Text
+            Select Case True
                 Case txtZwangspause.Text = ""
                     txtZwangspause.Text = 0
                 Case txtZwangspause.Text < 0
@@ -251,7 +251,7 @@ Partial Public Class Form1
 
             If IsNumeric(txtLoop(indexValue).Text) Then
 
-                Select Case txtLoop(indexValue).Text
+                Select Case True
                     Case txtLoop(indexValue).Text = ""
                         txtLoop(indexValue).Text = "1"
                         Loopwerte(indexValue) = CShort(txtLoop(indexValue).Text)

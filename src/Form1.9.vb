@@ -587,9 +587,9 @@ Partial Public Class Form1
         Dim minimi, minio As Short
         For d As Integer = 0 To 14
             If numUpDownArray(d).SelectedIndex = TricklerVentile - 2 Then
-                ' CShort throws on a non-numeric text box.
-                minimi = CShort(txtArray1(d).Text)    '' suche erste ZEILE 12 mit TICK nach oben
-                minio = CShort(txtArray3(d).Text)    '' suche erste ZEILE 12 mit TICK nach oben
+                ' A box in entry that holds no number gives its stored time.
+                If IsNumeric(txtArray1(d).Text) Then minimi = CShort(txtArray1(d).Text) Else minimi = CShort(Szeit(d))    '' suche erste ZEILE 12 mit TICK nach oben
+                If IsNumeric(txtArray3(d).Text) Then minio = CShort(txtArray3(d).Text) Else minio = CShort(Ozehn(d))    '' suche erste ZEILE 12 mit TICK nach oben
             End If
 
         Next

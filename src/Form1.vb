@@ -393,7 +393,7 @@ Start_Loop:     For Each s As String In My.Computer.Ports.SerialPortNames
             btnFotosetup.BackColor = Color.ForestGreen
         ElseIf PufferString = "s" And TextArray2_enabled = True And ExtLeer = False Then
             Fotosetup_gedrueckt = False
-            Ozeit(TextArray2_Zeile) = txtArray2(TextArray2_Zeile).Text
+            If IsNumeric(txtArray2(TextArray2_Zeile).Text) Then Ozeit(TextArray2_Zeile) = txtArray2(TextArray2_Zeile).Text
             If TextArray2_Zeile >= 0 Then
                 ' Arithmetic runs before the & joins. For example, Ozeit 80, Ozehn 0 and Vnum 2
                 ' give "100,79916,3,8,5". Valve numbers are 0-based in Vnum and 1-based on the

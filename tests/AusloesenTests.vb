@@ -97,6 +97,11 @@ Public Class AusloesenTests
     Sub Bilderschleife_loest_nacheinander_aus_und_stellt_alles_zurueck()
         Mit(Sub(f)
                 LogAn(f)
+                ' The wheel puts a negative entry back to zero.
+                Ereignis(Box(f, "Loop0"), "Enter")
+                Box(f, "Loop0").Text = "-2"
+                Ereignis(Box(f, "Loop0"), "MouseWheel", Maus(MouseButtons.None, -120))
+                Assert.Equal("0", Box(f, "Loop0").Text)
                 Tippe(Box(f, "Loop0"), "3")
                 Tippe(Box(f, "Loop1"), "1")
                 Tippe(Box(f, "txtSzeitPlus0"), "50")
@@ -121,6 +126,10 @@ Public Class AusloesenTests
     <Fact>
     Sub Zwangspause_zaehlt_nach_der_Endmeldung_herunter()
         Mit(Sub(f)
+                Ereignis(Box(f, "txtZwangspause"), "Enter")
+                Box(f, "txtZwangspause").Text = "-2"
+                Ereignis(Box(f, "txtZwangspause"), "MouseWheel", Maus(MouseButtons.None, 120))
+                Assert.Equal("0", Box(f, "txtZwangspause").Text)
                 Tippe(Box(f, "txtZwangspause"), "1")
                 Klick(f, "Auslösen")
                 Dim mitten As String = Nothing
@@ -149,6 +158,8 @@ Public Class AusloesenTests
 
                 ' With an opening-time box entered, "s" tests that valve alone.
                 Ereignis(Box(f, "Öffzeit0"), "Enter")
+                Empfange(f, "s")
+                Box(f, "Öffzeit0").Text = "x"
                 Empfange(f, "s")
                 Assert.Equal(2, Logeintraege().Length)
                 Ereignis(Box(f, "Öffzeit0"), "Leave")

@@ -25,6 +25,13 @@ Public Class ZeilenTests
                 Assert.Equal("0", Box(f, "Startzeit0").Text)
                 Tippe(Box(f, "txtAddition"), "0")
                 Assert.Equal("1", Box(f, "txtAddition").Text)
+                ' A step beyond the buttons' range reverts to 10; the wheel puts a negative step back to 0.
+                Tippe(Box(f, "txtAddition"), "40000")
+                Klick(f, "VSZplus0")
+                Assert.Equal({"10", "10"}, {Box(f, "txtAddition").Text, Box(f, "Startzeit0").Text})
+                Box(f, "txtAddition").Text = "-5"
+                Ereignis(Box(f, "txtAddition"), "MouseWheel", Maus(MouseButtons.None, 120))
+                Assert.Equal("0", Box(f, "txtAddition").Text)
 
                 Tippe(Box(f, "Startzeit2"), "abc")
                 Assert.Equal("300", Box(f, "Startzeit2").Text)
@@ -75,6 +82,22 @@ Public Class ZeilenTests
                 Assert.Equal({"999", "81", "183"}, {fein.Text, oeff.Text, summe.Text})
                 Speichern(f)
                 Assert.Equal({"102", "81", "999"}, {Setupwert(Texte(6), 0, 2), Setupwert(Texte(6), 0, 3), Setupwert(Texte(6), 0, 4)})
+
+                ' The wheel puts a negative entry back to zero; at zero, going down stays at zero.
+                Ereignis(oeff, "Enter")
+                oeff.Text = "-4"
+                Ereignis(oeff, "MouseWheel", Maus(MouseButtons.None, 120))
+                Assert.Equal("0", oeff.Text)
+                Ereignis(oeff, "Leave")
+                Tippe(fein, "0")
+                Ereignis(fein, "KeyDown", Taste(Keys.Down))
+                Assert.Equal({"0", "0"}, {fein.Text, oeff.Text})
+                Ereignis(fein, "MouseWheel", Maus(MouseButtons.None, -120))
+                Assert.Equal({"0", "0"}, {fein.Text, oeff.Text})
+                Ereignis(start, "Enter")
+                start.Text = "-5"
+                Ereignis(start, "MouseWheel", Maus(MouseButtons.None, 120))
+                Assert.Equal("0", start.Text)
             End Sub, frisch:=True)
     End Sub
 
@@ -82,7 +105,12 @@ Public Class ZeilenTests
     Sub Blitz_und_Bulb_Sync_schliessen_sich_aus_und_Blitze_folgen_der_Kamera()
         Mit(Sub(f)
                 Dim hsync = Menue(f, "HSyncToolStripMenuItem"), async = Menue(f, "ASyncToolStripMenuItem")
+                ' With the camera box in entry and empty, the flashes take its stored time.
+                Ereignis(Box(f, "Startzeit12"), "Enter")
+                Box(f, "Startzeit12").Text = ""
                 hsync.PerformClick()
+                Assert.Equal("1300", Box(f, "Startzeit10").Text)
+                Tippe(Box(f, "Startzeit12"), "1300")
                 async.PerformClick()
                 Assert.Equal({False, True}, {hsync.Checked, async.Checked})
                 hsync.PerformClick()
@@ -102,6 +130,10 @@ Public Class ZeilenTests
                 Assert.Equal("1/5", Ctl(Of Label)(f, "lblHilfszeiten").Text)
                 Menue(f, "DatenToolStripMenuItem").PerformClick()
                 Assert.Contains(vbCrLf & (1500 - 50 - 189) & ",29,15,1,5", f.Nachrichten.Text)
+                ' Down on the camera row keeps a linked row at zero.
+                Tippe(Box(f, "Startzeit10"), "0")
+                Ereignis(Box(f, "Startzeit12"), "KeyDown", Taste(Keys.Down))
+                Assert.Equal({"0", "1310"}, {Box(f, "Startzeit10").Text, Box(f, "Startzeit11").Text})
             End Sub, frisch:=True)
     End Sub
 
@@ -111,6 +143,8 @@ Public Class ZeilenTests
                 Dim oeff = Box(f, "Öffzeit0")
                 Ereignis(oeff, "Enter")
                 oeff.Text = "70"
+                Ereignis(oeff, "DoubleClick")
+                oeff.Text = "abc"
                 Ereignis(oeff, "DoubleClick")
                 Assert.True(Ctl(Of Button)(f, "Auslösen").Enabled)
                 Speichern(f)
