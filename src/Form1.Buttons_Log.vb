@@ -413,21 +413,21 @@ Partial Public Class Form1
 
                         If Vcbox(k) Then
 
-                            If IsNumeric(Me.numUpDownArray(k).SelectedItem) Then
+                            If IsNumeric(Me.cboVentil(k).SelectedItem) Then
 
                                 ' A two-digit item gets no leading space, so 10 lines up with "
                                 ' 9".
-                                If Me.numUpDownArray(k).SelectedItem = 10 Then
+                                If Me.cboVentil(k).SelectedItem = 10 Then
 
-                                    oStreamWriter.Write(Me.numUpDownArray(k).SelectedItem)
+                                    oStreamWriter.Write(Me.cboVentil(k).SelectedItem)
                                 Else
 
-                                    oStreamWriter.Write(" " & Me.numUpDownArray(k).SelectedItem)
+                                    oStreamWriter.Write(" " & Me.cboVentil(k).SelectedItem)
 
                                 End If
 
                             Else
-                                oStreamWriter.Write(Me.numUpDownArray(k).SelectedItem)
+                                oStreamWriter.Write(Me.cboVentil(k).SelectedItem)
                             End If
                             oStreamWriter.Write(vbTab)
                             ' Padding right-aligns the value, e.g. 5 becomes "    5" and 50
@@ -443,7 +443,7 @@ Partial Public Class Form1
                             End If
 
                             ' The second column is written only when the selected item is numeric.
-                            If IsNumeric(Me.numUpDownArray(k).SelectedItem) = True Then
+                            If IsNumeric(Me.cboVentil(k).SelectedItem) = True Then
 
                                 oStreamWriter.Write(vbTab)
 

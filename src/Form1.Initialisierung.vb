@@ -8,7 +8,7 @@ Partial Public Class Form1
 #Region "------------- Initialisierung aller Objekte mit Eigenschaften  -------------"
     ''' <summary>
     ''' Creates Zeilen + 1 opening-time boxes, tenth boxes and sum labels. txtArray2, txtArray3,
-    ''' lblArray, Ozeit and Ozehn all need that many slots.
+    ''' lblOeffzeit, Ozeit and Ozehn all need that many slots.
     ''' </summary>
     Private Sub Start_Öffnungszeitblock()
         '---------------- Öffnungszeitblock --------------------------------------------------------------------
@@ -68,11 +68,11 @@ Partial Public Class Form1
         Next
         '---------------- Öffnungszeitblock --------------------------------------------------------------------
         For i As Integer = 0 To Zeilen
-            lblArray(i) = New Label()
+            lblOeffzeit(i) = New Label()
             ' -------  Controls Properties -------
-            With lblArray(i)
+            With lblOeffzeit(i)
                 .Parent = Me
-                .Parent.Controls.Add(lblArray(i))
+                .Parent.Controls.Add(lblOeffzeit(i))
                 .Name = "lblOeffzeit" & i
                 .TextAlign = ContentAlignment.MiddleCenter
                 .BorderStyle = BorderStyle.None
@@ -518,7 +518,7 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Runs last among these builders. It reads numUpDownArray, txtArray1, txtArray2, txtArray3,
+    ''' Runs last among these builders. It reads cboVentil, txtArray1, txtArray2, txtArray3,
     ''' Bemerkungen and txtSZPlus for rows 0 to Zeilen_visible, so all of them must already exist
     ''' for every one of those rows.
     ''' </summary>
@@ -528,7 +528,7 @@ Partial Public Class Form1
         '___________________________ Optimierung des Musters ________________________________
         For i As Integer = 0 To Zeilen_visible
             If Vcbox(i) = False Then
-                numUpDownArray(i).Enabled = False
+                cboVentil(i).Enabled = False
                 txtArray1(i).Enabled = False
                 txtArray2(i).Enabled = False
                 Bemerkungen(i).Enabled = False
@@ -541,8 +541,8 @@ Partial Public Class Form1
             Else
                 ' Vnum is updated only for enabled rows. A disabled row keeps whatever Vnum held
                 ' before.
-                Vnum(i) = numUpDownArray(i).SelectedIndex
-                numUpDownArray(i).Enabled = True
+                Vnum(i) = cboVentil(i).SelectedIndex
+                cboVentil(i).Enabled = True
                 txtArray1(i).Enabled = True
                 txtArray2(i).Enabled = True
                 Bemerkungen(i).Enabled = True
@@ -552,20 +552,20 @@ Partial Public Class Form1
             End If
 
             '______ Öffnungszeit und Zehntel bei Blitz nicht sichtbar --------------
-            If numUpDownArray(i).SelectedIndex > TricklerVentile - 3 Then
+            If cboVentil(i).SelectedIndex > TricklerVentile - 3 Then
                 txtArray2(i).Visible = False
                 txtArray1(i).BackColor = Farbe_Blitz
                 txtArray3(i).BackColor = Farbe_Blitz
             End If
             '_______ Öffnungszeit und Zehntel bei Ventil  --------------
-            If numUpDownArray(i).SelectedIndex <= TricklerVentile - 3 Then
+            If cboVentil(i).SelectedIndex <= TricklerVentile - 3 Then
                 txtArray2(i).Visible = True
             End If
             '______ LabelArray mit addierten Zeiten abhängig von Sichtbarkeit der Zeiten--------------
             If txtArray2(i).Visible = True Then
-                lblArray(i).Text = Szeit(i) + Ozeit(i)
+                lblOeffzeit(i).Text = Szeit(i) + Ozeit(i)
             Else
-                lblArray(i).Text = Szeit(i)
+                lblOeffzeit(i).Text = Szeit(i)
             End If
         Next
     End Sub

@@ -28,7 +28,7 @@ Partial Public Class Form1
         ' Walks every created row up to Zeilen, not only visible ones, so all row arrays need
         ' Zeilen + 1 entries; rows above Zeilen_visible are hidden.
         For x = 0 To Zeilen
-            With numUpDownArray(x)
+            With cboVentil(x)
                 .Font = New Font(Schriftart1, Schriftgroesse1, FontStyle.Regular)
                 .Size = New System.Drawing.Size(SizeX(5), SizeY(3))
                 ' .Height is read after .Size is set, so the row pitch uses the new height: posY
@@ -49,7 +49,7 @@ Partial Public Class Form1
             End With
 
             'CHECKBOX
-            With checkBoxNUPArray(x)
+            With ckbVentil(x)
                 .ImageAlign = (ContentAlignment.MiddleCenter)
                 .Size = New System.Drawing.Size(SizeX(3), SizeY(3))
                 .Location = New Point(Startpos(9), posY + (x * posY_Faktor(2) * .Height))
@@ -90,7 +90,7 @@ Partial Public Class Form1
             End If
 
 
-            With btnArray1(x)
+            With btnMinus(x)
                 .Image = Button_bilder(1)
                 .Size = New System.Drawing.Size(SizeX(3), SizeY(3))
                 .Location = New Point(Startpos(11), posY - posYminus + (x * posY_Faktor(2) * .Height))
@@ -101,7 +101,7 @@ Partial Public Class Form1
                 End If
             End With
 
-            With btnArray2(x)
+            With btnPlus(x)
                 .Image = Button_bilder(0)
                 .BackColor = Farbe_Hintergrund
                 .Size = New System.Drawing.Size(SizeX(3), SizeY(3))
@@ -141,7 +141,7 @@ Partial Public Class Form1
                 End If
             End With
 
-            With lblArray(x)
+            With lblOeffzeit(x)
                 .Font = New Font(Schriftart1, Schriftgroesse1 - 6, FontStyle.Regular)
                 .Size = New System.Drawing.Size(SizeX(5), SizeY(2))
                 .Location = New Point(Startpos(16), posY_Summe(0) + (posY_Summe(1) * posY_Faktor(2) * x))
@@ -392,9 +392,9 @@ Partial Public Class Form1
         For x = 0 To Zeilen_visible
             ' Unchecked valves show the background colour, checked ones the colour of their valve.
             If Vcbox(x) = False Then
-                numUpDownArray(x).BackColor = Farbe_Hintergrund
+                cboVentil(x).BackColor = Farbe_Hintergrund
             Else
-                numUpDownArray(x).BackColor = Somecolor(Vnum(x))
+                cboVentil(x).BackColor = Somecolor(Vnum(x))
             End If
             txtArray1(x).Text = Szeit(x) 'Zeitzeile 1
             txtArray2(x).Text = Ozeit(x)
@@ -404,9 +404,9 @@ Partial Public Class Form1
                 txtLoop(x).Text = Loopwerte(x)
             End If
 
-            ' Changing SelectedIndex raises SelectedIndexChanged, so NumUpDown_Farben runs here
+            ' Changing SelectedIndex raises SelectedIndexChanged, so CboVentil_Farben runs here
             ' whenever the index differs, after the colour above was set.
-            numUpDownArray(x).SelectedIndex = Vnum(x)
+            cboVentil(x).SelectedIndex = Vnum(x)
         Next
 
         BemKom = True
@@ -472,10 +472,10 @@ Partial Public Class Form1
         Dim x As Integer
         Dim automatik As Integer
         For x = 0 To Zeilen
-            numUpDownArray(x) = New ComboBox()
-            With numUpDownArray(x)
+            cboVentil(x) = New ComboBox()
+            With cboVentil(x)
                 .Parent = Me
-                .Parent.Controls.Add(numUpDownArray(x))
+                .Parent.Controls.Add(cboVentil(x))
                 .Name = "numUDVentil" & x
                 ' Tab order: valve boxes from 10, start times from 100, txtAddition at 150; the
                 ' buttons have TabStop off and are skipped.
@@ -490,29 +490,29 @@ Partial Public Class Form1
                 For automatik = 0 To TricklerVentile
                     .Items.Add(ItemObject(automatik))
                 Next
-                ' The handlers are added after the first selection, so NumUpDown_Farben does not
+                ' The handlers are added after the first selection, so CboVentil_Farben does not
                 ' run for it.
                 .SelectedItem = ItemObject(Vnum(x))
-                AddHandler .Leave, AddressOf NumUpDownArray_Leave
-                AddHandler .SelectedIndexChanged, AddressOf NumUpDown_Farben
+                AddHandler .Leave, AddressOf CboVentil_Leave
+                AddHandler .SelectedIndexChanged, AddressOf CboVentil_Farben
             End With
             Dim automatikindex As Integer
             ' automatikindex is the index the ComboBox found for ItemObject(Vnum(x)).
-            automatikindex = numUpDownArray(x).SelectedIndex
+            automatikindex = cboVentil(x).SelectedIndex
             If Vcbox(x) = True Then
-                numUpDownArray(x).BackColor = Somecolor(automatikindex)
+                cboVentil(x).BackColor = Somecolor(automatikindex)
             Else
                 ' At creation an unchecked valve is dark grey; Werte_zuweisen later uses
                 ' Farbe_Hintergrund instead.
-                numUpDownArray(x).BackColor = Color.DarkGray
+                cboVentil(x).BackColor = Color.DarkGray
             End If
         Next
         'Checkboxen
         For x = 0 To Zeilen
-            checkBoxNUPArray(x) = New Button()
-            With checkBoxNUPArray(x)
+            ckbVentil(x) = New Button()
+            With ckbVentil(x)
                 .Parent = Me
-                .Parent.Controls.Add(checkBoxNUPArray(x))
+                .Parent.Controls.Add(ckbVentil(x))
                 .Name = "ckbVentil" & x
                 .TabStop = False
                 If Vcbox(x) = True Then
@@ -527,7 +527,7 @@ Partial Public Class Form1
                 If Zeilen > Zeilen_visible Then
                     .Visible = False
                 End If
-                AddHandler .Click, AddressOf CheckBoxNUPArray_clicked
+                AddHandler .Click, AddressOf CkbVentil_clicked
             End With
         Next
     End Sub
@@ -539,10 +539,10 @@ Partial Public Class Form1
         Dim x As Integer
         Dim Erzeug As Integer = Zeilen
         For x = 0 To Erzeug
-            btnArray1(x) = New Button()
-            With btnArray1(x)
+            btnMinus(x) = New Button()
+            With btnMinus(x)
                 .Parent = Me
-                .Parent.Controls.Add(btnArray1(x))
+                .Parent.Controls.Add(btnMinus(x))
                 .Name = "VSZminus" & x
                 .TabStop = False
                 .FlatStyle = FlatStyle.Flat
@@ -553,8 +553,8 @@ Partial Public Class Form1
                 If Zeilen > Zeilen_visible Then
                     .Visible = False
                 End If
-                AddHandler .Click, AddressOf BtnArray1_Click
-                AddHandler .Leave, AddressOf BtnArray1_leave
+                AddHandler .Click, AddressOf BtnMinus_Click
+                AddHandler .Leave, AddressOf BtnMinus_leave
             End With
 
         Next
@@ -592,10 +592,10 @@ Partial Public Class Form1
         Next
 
         For x = 0 To Erzeug
-            btnArray2(x) = New Button()
-            With btnArray2(x)
+            btnPlus(x) = New Button()
+            With btnPlus(x)
                 .Parent = Me
-                .Parent.Controls.Add(btnArray2(x))
+                .Parent.Controls.Add(btnPlus(x))
                 .Name = "VSZplus" & x
                 .TabStop = False
                 .Image = Button_bilder(0)
@@ -606,8 +606,8 @@ Partial Public Class Form1
                 If Zeilen > Zeilen_visible Then
                     .Visible = False
                 End If
-                AddHandler .Click, AddressOf BtnArray2_Click
-                AddHandler .Leave, AddressOf BtnArray2_leave
+                AddHandler .Click, AddressOf BtnPlus_Click
+                AddHandler .Leave, AddressOf BtnPlus_leave
             End With
         Next
         txtAddition = New TextBox()

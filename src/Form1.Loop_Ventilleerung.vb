@@ -31,10 +31,10 @@ Partial Public Class Form1
                         ' from txtArray2.
                         txtArray3(i).Text = 999
 
-                        If numUpDownArray(i).SelectedIndex > 9 Then txtArray1(i).Text = txtArray1(i).Text - 1
+                        If cboVentil(i).SelectedIndex > 9 Then txtArray1(i).Text = txtArray1(i).Text - 1
 
 
-                        If numUpDownArray(i).SelectedIndex < 10 Then txtArray2(i).Text = txtArray2(i).Text - 1
+                        If cboVentil(i).SelectedIndex < 10 Then txtArray2(i).Text = txtArray2(i).Text - 1
 
                         ' Neither upper part goes below 0; with nothing to borrow the low part
                         ' stays at 0 too.
@@ -45,16 +45,16 @@ Partial Public Class Form1
 
                     End If
                     '切换液
-                    If numUpDownArray(i).SelectedIndex = 10 And HSyncToolStripMenuItem.Checked Then
+                    If cboVentil(i).SelectedIndex = 10 And HSyncToolStripMenuItem.Checked Then
                         HBZeit_Vergleich() '同步刷新
                     End If
                     '方法2
-                    If numUpDownArray(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
+                    If cboVentil(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
                         ' Rows 0 to 14 with a selection above 10 move by the same step as row i,
                         ' so their distance to it stays the same. Their carry always goes to
                         ' txtArray1.
                         For j = 0 To 14
-                            If numUpDownArray(j).SelectedIndex > 10 Then
+                            If cboVentil(j).SelectedIndex > 10 Then
 
                                 txtArray3(j).Text = txtArray3(j).Text - 1
                                 '----检查是否小于0------
@@ -77,21 +77,21 @@ Partial Public Class Form1
                     If txtArray3(i).Text > 999 Then
 
                         txtArray3(i).Text = 0
-                        If numUpDownArray(i).SelectedIndex > 9 Then txtArray1(i).Text = txtArray1(i).Text + 1 ''  nicht bei Lsm
-                        If numUpDownArray(i).SelectedIndex < 10 Then txtArray2(i).Text = txtArray2(i).Text + 1 ''bei Lsm
+                        If cboVentil(i).SelectedIndex > 9 Then txtArray1(i).Text = txtArray1(i).Text + 1 ''  nicht bei Lsm
+                        If cboVentil(i).SelectedIndex < 10 Then txtArray2(i).Text = txtArray2(i).Text + 1 ''bei Lsm
                         Szeit(i) = txtArray1(i).Text
                         Ozeit(i) = txtArray2(i).Text
 
 
                     End If
                     '切换液
-                    If numUpDownArray(i).SelectedIndex = 10 And HSyncToolStripMenuItem.Checked Then
+                    If cboVentil(i).SelectedIndex = 10 And HSyncToolStripMenuItem.Checked Then
                         HBZeit_Vergleich() '同步刷新
                     End If
                     '方法2
-                    If numUpDownArray(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
+                    If cboVentil(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
                         For j = 0 To 14
-                            If numUpDownArray(j).SelectedIndex > 10 Then
+                            If cboVentil(j).SelectedIndex > 10 Then
                                 txtArray3(j).Text = txtArray3(j).Text + 1
                                 '----检查是否大于999------
                                 If txtArray3(j).Text > 999 Then
@@ -231,14 +231,14 @@ Partial Public Class Form1
     Private Sub BtnLoopStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         'txt(10).Text,(11),txtArray1(),Zwangspause
         loop_beendet = True
-        ' Puts back the values held in loop_bilderanzahl, loop_Wartezeit, txtArray1_old and
+        ' Puts back the values held in loop_bilderanzahl, loop_Wartezeit, Szeit_vor_Loop and
         ' Zwangspause_save. Rows 3 to 7 and the forced pause return to those values.
         txtLoop(0).Text = loop_bilderanzahl
         txtLoop(1).Text = loop_Wartezeit
         lblLoop(2).Text = txtLoop(1).Text ' läuft noch nicht
         For i = 3 To 7 '11 Randnummern + 4 extra (3 für Zeit; 1 für vent)
-            txtArray1(i).Text = txtArray1_old(i)
-            Szeit(i) = txtArray1_old(i)
+            txtArray1(i).Text = Szeit_vor_Loop(i)
+            Szeit(i) = Szeit_vor_Loop(i)
         Next
         Nachrichten.AppendText(ControlChars.NewLine & linie(37))
         txtZwangspause.Text = Zwangspause_save
@@ -254,7 +254,7 @@ Partial Public Class Form1
             loop_bilderanzahl = txtLoop(0).Text
             loop_Wartezeit = txtLoop(1).Text
             For i = 3 To 7
-                txtArray1_old(i) = txtArray1(i).Text
+                Szeit_vor_Loop(i) = txtArray1(i).Text
             Next
             Zwangspause_save = txtZwangspause.Text
             loop_gestartet = True
@@ -516,8 +516,8 @@ Partial Public Class Form1
                         For vzz = 0 To Zeilen
                             ' Only ticked rows whose selection equals this valve index take the
                             ' new colour.
-                            If numUpDownArray(vzz).SelectedIndex = i And Vcbox(vzz) Then
-                                numUpDownArray(vzz).BackColor = Somecolor(i)
+                            If cboVentil(vzz).SelectedIndex = i And Vcbox(vzz) Then
+                                cboVentil(vzz).BackColor = Somecolor(i)
                             End If
                         Next
                         Exit Sub

@@ -58,19 +58,19 @@ Partial Public Class Form1
             txtArray2(i).ForeColor = Farbe_Vordergrund
             txtArray3(i).BackColor = Farbe_Textbox
             txtArray3(i).ForeColor = Farbe_Vordergrund
-            lblArray(i).BackColor = Farbe_Textfeld
-            lblArray(i).ForeColor = Farbe_Zeiten
+            lblOeffzeit(i).BackColor = Farbe_Textfeld
+            lblOeffzeit(i).ForeColor = Farbe_Zeiten
             Bemerkungen(i).BackColor = Farbe_Textbox
             Bemerkungen(i).ForeColor = Farbe_Vordergrund
             'Den Vergrößerten HB nur farblich behandeln!! NICHT in der Bemerkung!
-            If (numUpDownArray(i).SelectedIndex > (TricklerVentile - 3)) Then
+            If (cboVentil(i).SelectedIndex > (TricklerVentile - 3)) Then
                 ' Valve indices above TricklerVentile - 3, which are the top three, are styled as
                 ' flash rows. The duration box is hidden and the label shows the start time alone.
                 ' With TricklerVentile = 8, indices 6, 7 and 8 qualify.
                 txtArray2(i).Visible = False
                 txtArray1(i).BackColor = Farbe_Blitz
                 txtArray3(i).BackColor = Farbe_Blitz
-                lblArray(i).Text = CStr(Szeit(i))
+                lblOeffzeit(i).Text = CStr(Szeit(i))
             End If
         Next
 
@@ -190,7 +190,7 @@ Partial Public Class Form1
     End Sub
 
     '########## NUP zum Lesen des eingestellten Ventils und MAHF-Drehen ##########
-    Private Sub NumUpDownArray_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CboVentil_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         ' Identifiziert NUP und cbox
         Dim cBoxArray As ComboBox = CType(sender, ComboBox)
@@ -199,8 +199,8 @@ Partial Public Class Form1
         ' sender is not in the array, and the row work is skipped.
         Dim IndexOfSender As Integer = -1
 
-        For i As Integer = LBound(numUpDownArray) To UBound(numUpDownArray)
-            If numUpDownArray(i) Is cBoxArray Then
+        For i As Integer = LBound(cboVentil) To UBound(cboVentil)
+            If cboVentil(i) Is cBoxArray Then
                 IndexOfSender = i
                 Exit For
             End If
@@ -210,19 +210,19 @@ Partial Public Class Form1
 
             ' With no selection the row falls back to valve 0, so Vnum and the colour lookup get a
             ' valid index.
-            If numUpDownArray(IndexOfSender).SelectedIndex < 0 Then
-                numUpDownArray(IndexOfSender).SelectedIndex = 0
+            If cboVentil(IndexOfSender).SelectedIndex < 0 Then
+                cboVentil(IndexOfSender).SelectedIndex = 0
             End If
 
             'Neue Farben plus Neues Ventil:
             For k As Integer = 0 To TricklerVentile
-                If numUpDownArray(IndexOfSender).SelectedIndex = k Then
+                If cboVentil(IndexOfSender).SelectedIndex = k Then
                     ' An index outside 0..TricklerVentile matches no k and keeps the previous
                     ' colour.
-                    numUpDownArray(IndexOfSender).BackColor = Somecolor(k)
+                    cboVentil(IndexOfSender).BackColor = Somecolor(k)
                 End If
             Next
-            Vnum(IndexOfSender) = CShort(numUpDownArray(IndexOfSender).SelectedIndex)
+            Vnum(IndexOfSender) = CShort(cboVentil(IndexOfSender).SelectedIndex)
             'Undo Vergleich neu:
             If OldValue(IndexOfSender) <> Vnum(IndexOfSender) Then
                 ' undochange is raised in these handlers and cleared once AllesSenden has saved
@@ -233,7 +233,7 @@ Partial Public Class Form1
     End Sub
 
     '########## Wenn NUP einen neuen Index hat ##########
-    Private Sub NumUpDown_Farben(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CboVentil_Farben(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         ' Identifiziert NUP und cbox
         Dim cBoxArray As ComboBox = CType(sender, ComboBox)
@@ -242,8 +242,8 @@ Partial Public Class Form1
         ' normal layout, and updates Vnum.
         Dim IndexOfSender As Integer = -1
 
-        For i As Integer = LBound(numUpDownArray) To UBound(numUpDownArray)
-            If numUpDownArray(i) Is cBoxArray Then
+        For i As Integer = LBound(cboVentil) To UBound(cboVentil)
+            If cboVentil(i) Is cBoxArray Then
                 IndexOfSender = i
                 ' OldValue must be taken here, before Vnum is overwritten further down, so the
                 ' Leave handler can still see the valve selected before the change.
@@ -257,15 +257,15 @@ Partial Public Class Form1
             ' ########## NUP ########
             ' Neue Farben bei Index-Wechsel plus Neues Ventil (Vnum):
             For k As Integer = 0 To TricklerVentile
-                If numUpDownArray(IndexOfSender).SelectedIndex = k Then
-                    numUpDownArray(IndexOfSender).BackColor = Somecolor(k)
+                If cboVentil(IndexOfSender).SelectedIndex = k Then
+                    cboVentil(IndexOfSender).BackColor = Somecolor(k)
                 End If
                 'Den Vergrößerten HB nur farblich behandeln!! NICHT in der Bemerkung!
-                If (numUpDownArray(IndexOfSender).SelectedIndex > (TricklerVentile - 3)) Then
+                If (cboVentil(IndexOfSender).SelectedIndex > (TricklerVentile - 3)) Then
                     txtArray2(IndexOfSender).Visible = False
                     txtArray1(IndexOfSender).BackColor = Farbe_Blitz
                     txtArray3(IndexOfSender).BackColor = Farbe_Blitz
-                    lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
+                    lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
                     ' Zeiten brauchen einen neuen Anstoss
                     Hilfszeiten()
                 Else
@@ -274,13 +274,13 @@ Partial Public Class Form1
                     txtArray1(IndexOfSender).BackColor = Farbe_Textbox
                     txtArray3(IndexOfSender).BackColor = Farbe_Textbox
                     ' Normal rows show the sum of start time and Ozeit.
-                    lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
+                    lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
                 End If
             Next
-            Vnum(IndexOfSender) = CShort(numUpDownArray(IndexOfSender).SelectedIndex)
+            Vnum(IndexOfSender) = CShort(cboVentil(IndexOfSender).SelectedIndex)
 
             'Undo Vergleich neu:
-            If OldValue(IndexOfSender) <> numUpDownArray(IndexOfSender).SelectedIndex Then
+            If OldValue(IndexOfSender) <> cboVentil(IndexOfSender).SelectedIndex Then
                 undochange = True
             End If
         End If
@@ -288,7 +288,7 @@ Partial Public Class Form1
 
 #Region "Arrays"
     '########## Click Box zur Aktivierung und Anzeigen ##########
-    Private Sub CheckBoxNUPArray_clicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CkbVentil_clicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         '     Identifiziert NUP und cbox
         Dim cBoxArray As Button = CType(sender, Button)
@@ -297,8 +297,8 @@ Partial Public Class Form1
         ' 2 for on.
         Dim IndexOfSender As Integer = -1
 
-        For i As Integer = LBound(checkBoxNUPArray) To UBound(checkBoxNUPArray)
-            If checkBoxNUPArray(i) Is cBoxArray Then
+        For i As Integer = LBound(ckbVentil) To UBound(ckbVentil)
+            If ckbVentil(i) Is cBoxArray Then
                 IndexOfSender = i
                 Exit For
             End If
@@ -306,9 +306,9 @@ Partial Public Class Form1
 
         'this entry was found in the array,
         If IndexOfSender >= 0 And Vcbox(IndexOfSender) = True Then
-            checkBoxNUPArray(IndexOfSender).Image = Button_bilder(3)
+            ckbVentil(IndexOfSender).Image = Button_bilder(3)
             Vcbox(IndexOfSender) = False
-            numUpDownArray(IndexOfSender).Enabled = False
+            cboVentil(IndexOfSender).Enabled = False
             txtArray1(IndexOfSender).Enabled = False
             txtArray2(IndexOfSender).Enabled = False
             Bemerkungen(IndexOfSender).Enabled = False
@@ -321,10 +321,10 @@ Partial Public Class Form1
 
         Else
             ' Muss erst mit Bedingung True ausgeführt werden, Logfile !!
-            Vnum(IndexOfSender) = CShort(numUpDownArray(IndexOfSender).SelectedIndex)
-            checkBoxNUPArray(IndexOfSender).Image = Button_bilder(2)
+            Vnum(IndexOfSender) = CShort(cboVentil(IndexOfSender).SelectedIndex)
+            ckbVentil(IndexOfSender).Image = Button_bilder(2)
             Vcbox(IndexOfSender) = True
-            numUpDownArray(IndexOfSender).Enabled = True
+            cboVentil(IndexOfSender).Enabled = True
             txtArray1(IndexOfSender).Enabled = True
             txtArray2(IndexOfSender).Enabled = True
             Bemerkungen(IndexOfSender).Enabled = True
@@ -334,21 +334,21 @@ Partial Public Class Form1
             End If
         End If
 
-        Dim checkboxNUPindex As Integer = numUpDownArray(IndexOfSender).SelectedIndex
+        Dim checkboxNUPindex As Integer = cboVentil(IndexOfSender).SelectedIndex
 
         'CheckBox Farben wechseln
         If Vcbox(IndexOfSender) = True Then
             ' Enabled rows show their valve colour, and disabled rows the neutral button colour.
-            numUpDownArray(IndexOfSender).BackColor = Somecolor(checkboxNUPindex)
+            cboVentil(IndexOfSender).BackColor = Somecolor(checkboxNUPindex)
         Else
-            numUpDownArray(IndexOfSender).BackColor = Farbe_Buttons
+            cboVentil(IndexOfSender).BackColor = Farbe_Buttons
         End If
 
         Hilfszeiten()
     End Sub
 
     '########## Rechtsklick vermindern Array1 ##########
-    Private Sub BtnArray1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BtnMinus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         '     Identifiziert NUP und cbox
         Dim cBoxArray As Button = CType(sender, Button)
@@ -359,8 +359,8 @@ Partial Public Class Form1
         ' by this button.
         Dim prefillbutton As Short = CShort(txtAddition.Text)
 
-        For i As Integer = LBound(btnArray1) To UBound(btnArray1)
-            If btnArray1(i) Is cBoxArray Then
+        For i As Integer = LBound(btnMinus) To UBound(btnMinus)
+            If btnMinus(i) Is cBoxArray Then
                 IndexOfSender = i
                 ' OldValue is captured before any change so the Leave handler can detect an edit.
                 OldValue(i) = CShort(Szeit(i))
@@ -373,17 +373,17 @@ Partial Public Class Form1
             txtArray1(IndexOfSender).Text = CStr(CDbl(txtArray1(IndexOfSender).Text) - prefillbutton)
             ' HSync reacts only to rows set to valve index TricklerVentile - 2, the same index
             ' that drives the ASync shift below.
-            If numUpDownArray(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
+            If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
                 HBZeit_Vergleich()
             End If
 
             'Die nachfolgenden Zeiten vergrößern, wenn ASync aktiviert ist. Nur für dieses Ventil!
-            If numUpDownArray(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
+            If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
                 ' When the edited row uses valve index TricklerVentile - 2, every row from 0 to 14
                 ' with a higher index moves by the same step, whether or not that row is enabled.
                 ' With TricklerVentile = 8, editing an index-6 row also moves rows set to 7 or 8.
                 For i As Integer = 0 To 14
-                    If numUpDownArray(i).SelectedIndex > (TricklerVentile - 2) Then
+                    If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
                         txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) - prefillbutton)
                         Szeit(i) = CInt(txtArray1(i).Text)
                     End If
@@ -400,9 +400,9 @@ Partial Public Class Form1
             Szeit(IndexOfSender) = CInt(txtArray1(IndexOfSender).Text)
 
             If txtArray2(IndexOfSender).Visible = True Then
-                lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
+                lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
             Else
-                lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
+                lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
             End If
 
             ' Aqua on red marks the row as edited until its Leave handler restores the normal or
@@ -431,7 +431,7 @@ Partial Public Class Form1
     End Sub
 
     '########## Leave Array1 ##########
-    Private Sub BtnArray1_leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BtnMinus_leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         '     Identifiziert NUP und cbox
         Dim cBoxArray As Button = CType(sender, Button)
@@ -439,8 +439,8 @@ Partial Public Class Form1
         ' compares with the value captured at click time.
         Dim IndexOfSender As Integer = -1
 
-        For i As Integer = LBound(btnArray1) To UBound(btnArray1)
-            If btnArray1(i) Is cBoxArray Then
+        For i As Integer = LBound(btnMinus) To UBound(btnMinus)
+            If btnMinus(i) Is cBoxArray Then
                 IndexOfSender = i
                 Exit For
             End If
@@ -454,9 +454,9 @@ Partial Public Class Form1
             Szeit(IndexOfSender) = CInt(txtArray1(IndexOfSender).Text)
 
             If txtArray2(IndexOfSender).Visible = True Then
-                lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
+                lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
             Else
-                lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
+                lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
             End If
 
             'Undo Vergleich neu:
@@ -469,14 +469,14 @@ Partial Public Class Form1
             txtArray1(IndexOfSender).BackColor = Farbe_Textbox
             txtArray1(IndexOfSender).ForeColor = Farbe_Vordergrund
 
-            If numUpDownArray(IndexOfSender).SelectedIndex > (TricklerVentile - 3) Then
+            If cboVentil(IndexOfSender).SelectedIndex > (TricklerVentile - 3) Then
                 ' Flash rows get their colour back after the reset above. Swapping the order would
                 ' leave them in the text box colour.
                 txtArray1(IndexOfSender).BackColor = Farbe_Blitz
                 txtArray3(IndexOfSender).BackColor = Farbe_Blitz
             End If
         End If
-        ' This pass runs even when the sender was not found in btnArray1.
+        ' This pass runs even when the sender was not found in btnMinus.
         If ASyncToolStripMenuItem.Checked = True Then
             For i As Integer = 0 To 14
                 If CDbl(txtArray1(i).Text) < 0 Then
@@ -524,9 +524,9 @@ Partial Public Class Form1
             Szeit(IndexOfSender) = CInt(txtArray1(IndexOfSender).Text)
 
             If txtArray2(IndexOfSender).Visible = True Then
-                lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
+                lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
             Else
-                lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
+                lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
             End If
 
             'Undo Vergleich neu:
@@ -536,7 +536,7 @@ Partial Public Class Form1
             txtArray1(IndexOfSender).BackColor = Farbe_Textbox
             txtArray1(IndexOfSender).ForeColor = Farbe_Vordergrund
 
-            If numUpDownArray(IndexOfSender).SelectedIndex > (TricklerVentile - 3) Then
+            If cboVentil(IndexOfSender).SelectedIndex > (TricklerVentile - 3) Then
                 txtArray1(IndexOfSender).BackColor = Farbe_Blitz
                 txtArray3(IndexOfSender).BackColor = Farbe_Blitz
             End If
@@ -597,13 +597,13 @@ Partial Public Class Form1
                     Szeit(IndexOfSender) = CInt(txtArray1(IndexOfSender).Text)
                 Case Keys.Up And IsNumeric(txtArray1(IndexOfSender).Text)
                     txtArray1(IndexOfSender).Text = CStr(CDbl(txtArray1(IndexOfSender).Text) + 1)
-                    If numUpDownArray(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
+                    If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
                         HBZeit_Vergleich()
                     End If
                     'Die nachfolgenden Zeiten vergrößern, wenn ASync aktiviert ist. Nur für dieses Ventil!
-                    If numUpDownArray(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
+                    If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
                         For i As Integer = 0 To 14
-                            If numUpDownArray(i).SelectedIndex > (TricklerVentile - 2) Then
+                            If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
                                 txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) + 1)
                                 Szeit(i) = CInt(txtArray1(i).Text)
                                 Oeffzeit_anzeigen(i)
@@ -618,12 +618,12 @@ Partial Public Class Form1
                     ' Nichts
                 Case Keys.Down And IsNumeric(txtArray1(IndexOfSender).Text)
                     txtArray1(IndexOfSender).Text = CStr(CDbl(txtArray1(IndexOfSender).Text) - 1)
-                    If numUpDownArray(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
+                    If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
                         HBZeit_Vergleich()
                     End If
-                    If numUpDownArray(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
+                    If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
                         For i As Integer = 0 To 14
-                            If numUpDownArray(i).SelectedIndex > (TricklerVentile - 2) Then
+                            If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
                                 txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) - 1)
                                 ' Linked rows stop at 0, as on the minus button.
                                 If CDbl(txtArray1(i).Text) < 0 Then txtArray1(i).Text = CStr(0)
@@ -666,13 +666,13 @@ Partial Public Class Form1
                         Exit Sub
                     Case Else
                         CountUpDown(e, txtArray1(IndexOfSender), addLooptxt, 1)
-                        If numUpDownArray(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
+                        If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
                             HBZeit_Vergleich()
                         End If
                         'Die nachfolgenden Zeiten vergrößern, wenn ASync aktiviert ist. Nur für dieses Ventil!
-                        If numUpDownArray(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
+                        If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
                             For i As Integer = 0 To 14
-                                If numUpDownArray(i).SelectedIndex > (TricklerVentile - 2) Then
+                                If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
                                     ' Linked rows get the same wheel step as the edited row.
                                     CountUpDown(e, txtArray1(i), addLooptxt, 1)
                                     Szeit(i) = CInt(txtArray1(i).Text)
@@ -683,9 +683,9 @@ Partial Public Class Form1
                         Szeit(IndexOfSender) = CInt(txtArray1(IndexOfSender).Text)
 
                         If txtArray2(IndexOfSender).Visible = True Then
-                            lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
+                            lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
                         Else
-                            lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
+                            lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
                         End If
                         Hilfszeiten()
                 End Select
@@ -695,17 +695,17 @@ Partial Public Class Form1
     End Sub
 
     '########## Rechtsklick vergrößern Array2 ##########
-    Private Sub BtnArray2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BtnPlus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         '-----     Identifiziert NUP und cbox -----------
         Dim cBoxArray As Button = CType(sender, Button)
         ' Raises the start time by the txtAddition step and applies the same HSync and ASync
-        ' linkage as BtnArray1_Click.
+        ' linkage as BtnMinus_Click.
         Dim IndexOfSender As Integer = -1
         Dim prefillbutton As Short = CShort(txtAddition.Text)
 
-        For i As Integer = LBound(btnArray2) To UBound(btnArray2)
-            If btnArray2(i) Is cBoxArray Then
+        For i As Integer = LBound(btnPlus) To UBound(btnPlus)
+            If btnPlus(i) Is cBoxArray Then
                 IndexOfSender = i
                 OldValue(i) = CShort(Szeit(i))
                 Exit For
@@ -715,13 +715,13 @@ Partial Public Class Form1
         If IndexOfSender >= 0 Then
             txtArray1(IndexOfSender).Text = CStr(CDbl(txtArray1(IndexOfSender).Text) + prefillbutton)
 
-            If numUpDownArray(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
+            If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
                 HBZeit_Vergleich()
             End If
             'Die nachfolgenden Zeiten vergrößern, wenn ASync aktiviert ist. Nur für dieses Ventil!
-            If numUpDownArray(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
+            If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
                 For i As Integer = 0 To 14
-                    If numUpDownArray(i).SelectedIndex > (TricklerVentile - 2) Then
+                    If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
                         txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) + prefillbutton)
                         Szeit(i) = CInt(txtArray1(i).Text)
                         Oeffzeit_anzeigen(i)
@@ -731,9 +731,9 @@ Partial Public Class Form1
             Szeit(IndexOfSender) = CInt(txtArray1(IndexOfSender).Text)
 
             If txtArray2(IndexOfSender).Visible = True Then
-                lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
+                lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender) + Ozeit(IndexOfSender))
             Else
-                lblArray(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
+                lblOeffzeit(IndexOfSender).Text = CStr(Szeit(IndexOfSender))
             End If
 
             txtArray1(IndexOfSender).BackColor = Color.Aqua

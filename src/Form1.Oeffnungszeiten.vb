@@ -1,13 +1,13 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Sub BtnArray2_leave(sender As Object, e As EventArgs)
+    Private Sub BtnPlus_leave(sender As Object, e As EventArgs)
         Dim clickedButton As Button = CType(sender, Button)
         Dim i As Integer = -1
         ' The row is found by reference. If the sender is not in the array, i stays -1 and nothing
         ' is updated.
-        For index As Integer = LBound(btnArray2) To UBound(btnArray2)
-            If btnArray2(index) Is clickedButton Then
+        For index As Integer = LBound(btnPlus) To UBound(btnPlus)
+            If btnPlus(index) Is clickedButton Then
                 i = index
                 Exit For
             End If
@@ -18,9 +18,9 @@ Partial Public Class Form1
             Szeit(i) = CInt(txtArray1(i).Text)
             ' The total includes the offset only while the offset box is shown.
             If txtArray2(i).Visible = True Then
-                lblArray(i).Text = CStr(Szeit(i) + Ozeit(i))
+                lblOeffzeit(i).Text = CStr(Szeit(i) + Ozeit(i))
             Else
-                lblArray(i).Text = CStr(Szeit(i))
+                lblOeffzeit(i).Text = CStr(Szeit(i))
             End If
             If OldValue(i) <> CDbl(txtArray1(i).Text) Then undochange = True
             ' Colours are reset before the flash check, so the flash colour overrides them and a
@@ -29,7 +29,7 @@ Partial Public Class Form1
             txtArray1(i).ForeColor = Farbe_Vordergrund
             ' Rows above TricklerVentile - 3 are drawn in the flash colour, e.g. with
             ' TricklerVentile = 12 that means indexes 10 and up.
-            If numUpDownArray(i).SelectedIndex > TricklerVentile - 3 Then
+            If cboVentil(i).SelectedIndex > TricklerVentile - 3 Then
                 txtArray1(i).BackColor = Farbe_Blitz
                 txtArray3(i).BackColor = Farbe_Blitz
             End If
@@ -107,9 +107,9 @@ Partial Public Class Form1
             If CDbl(txtArray2(i).Text) < 0 Then txtArray2(i).Text = CStr(0)
             Ozeit(i) = CInt(txtArray2(i).Text)
             If txtArray2(i).Visible = True Then
-                lblArray(i).Text = CStr(Szeit(i) + Ozeit(i))
+                lblOeffzeit(i).Text = CStr(Szeit(i) + Ozeit(i))
             Else
-                lblArray(i).Text = CStr(Szeit(i))
+                lblOeffzeit(i).Text = CStr(Szeit(i))
             End If
             If OldValue(i) <> CDbl(txtArray2(i).Text) Then undochange = True
             txtArray2(i).BackColor = Farbe_Textbox
@@ -189,9 +189,9 @@ Partial Public Class Form1
                         CountUpDown(e, txtArray2(i), UP_Down, 1)
                         Ozeit(i) = CInt(txtArray2(i).Text)
                         If txtArray2(i).Visible = True Then
-                            lblArray(i).Text = CStr(Szeit(i) + Ozeit(i))
+                            lblOeffzeit(i).Text = CStr(Szeit(i) + Ozeit(i))
                         Else
-                            lblArray(i).Text = CStr(Szeit(i))
+                            lblOeffzeit(i).Text = CStr(Szeit(i))
                         End If
                 End Select
 
@@ -242,7 +242,7 @@ Partial Public Class Form1
 
             txtArray3(i).BackColor = Farbe_Textbox
             txtArray3(i).ForeColor = Farbe_Vordergrund
-            If numUpDownArray(i).SelectedIndex > TricklerVentile - 3 Then
+            If cboVentil(i).SelectedIndex > TricklerVentile - 3 Then
                 txtArray1(i).BackColor = Farbe_Blitz
                 txtArray3(i).BackColor = Farbe_Blitz
             End If
@@ -298,7 +298,7 @@ Partial Public Class Form1
                 ' three cached values are then re-read.
                 Case Keys.Up And txtArray3(i).Text > "998"
                     txtArray3(i).Text = CStr(0)
-                    If numUpDownArray(i).SelectedIndex > 9 Then
+                    If cboVentil(i).SelectedIndex > 9 Then
                         txtArray1(i).Text = CDbl(txtArray1(i).Text) + 1
                     Else
                         txtArray2(i).Text = CDbl(txtArray2(i).Text) + 1
@@ -313,12 +313,12 @@ Partial Public Class Form1
 
                     ' With HSync checked, any step on the row at index 10 triggers
                     ' HBZeit_Vergleich.
-                    If numUpDownArray(i).SelectedIndex = 10 And HSyncToolStripMenuItem.Checked Then HBZeit_Vergleich()
+                    If cboVentil(i).SelectedIndex = 10 And HSyncToolStripMenuItem.Checked Then HBZeit_Vergleich()
                     ' With ASync checked, a step on the row at index 10 moves every row above
                     ' index 10 by the same step. The loop expects at least 15 rows.
-                    If numUpDownArray(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
+                    If cboVentil(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
                         For y As Integer = 0 To 14
-                            If numUpDownArray(y).SelectedIndex > 10 Then
+                            If cboVentil(y).SelectedIndex > 10 Then
                                 txtArray3(y).Text = CDbl(txtArray3(y).Text) + 1
                                 Ozehn(y) = CInt(txtArray3(y).Text)
                             End If
@@ -333,7 +333,7 @@ Partial Public Class Form1
                 ' whole-unit boxes are then held at 0 or above.
                 Case Keys.Down And txtArray3(i).Text < "1"
                     txtArray3(i).Text = CStr(999)
-                    If numUpDownArray(i).SelectedIndex > 9 Then
+                    If cboVentil(i).SelectedIndex > 9 Then
                         txtArray1(i).Text = CDbl(txtArray1(i).Text) - 1
                     Else
                         txtArray2(i).Text = CDbl(txtArray2(i).Text) - 1
@@ -347,10 +347,10 @@ Partial Public Class Form1
                 Case Keys.Down And IsNumeric(txtArray3(i).Text)
                     txtArray3(i).Text = CDbl(txtArray3(i).Text) - 1
                     Ozehn(i) = CInt(txtArray3(i).Text)
-                    If numUpDownArray(i).SelectedIndex = 10 And HSyncToolStripMenuItem.Checked Then HBZeit_Vergleich()
-                    If numUpDownArray(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
+                    If cboVentil(i).SelectedIndex = 10 And HSyncToolStripMenuItem.Checked Then HBZeit_Vergleich()
+                    If cboVentil(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
                         For y As Integer = 0 To 14
-                            If numUpDownArray(y).SelectedIndex > 10 Then
+                            If cboVentil(y).SelectedIndex > 10 Then
                                 txtArray3(y).Text = CDbl(txtArray3(y).Text) - 1
                                 Ozehn(y) = CInt(txtArray3(y).Text)
                             End If

@@ -102,7 +102,7 @@ Partial Public Class Form1
         ' Starts again from Kameralag on every call, so repeated calls do not add the span twice.
         Kameralag_save = Kameralag
         For j = 0 To 14
-            If numUpDownArray(j).SelectedIndex > 9 And Vcbox(j) = True Then ' Zeile 10 ist Fotoauslösung
+            If cboVentil(j).SelectedIndex > 9 And Vcbox(j) = True Then ' Zeile 10 ist Fotoauslösung
                 If Szeit(j) > 0 Then
                     initWert(j) = CShort(Szeit(j)) ' Initialwerte zuweisen
                     kleinWert(j) = CShort(Szeit(j))
@@ -586,7 +586,7 @@ Partial Public Class Form1
     Private Sub HBZeit_Vergleich()
         Dim minimi, minio As Short
         For d As Integer = 0 To 14
-            If numUpDownArray(d).SelectedIndex = TricklerVentile - 2 Then
+            If cboVentil(d).SelectedIndex = TricklerVentile - 2 Then
                 ' A box in entry that holds no number gives its stored time.
                 If IsNumeric(txtArray1(d).Text) Then minimi = CShort(txtArray1(d).Text) Else minimi = CShort(Szeit(d))    '' suche erste ZEILE 12 mit TICK nach oben
                 If IsNumeric(txtArray3(d).Text) Then minio = CShort(txtArray3(d).Text) Else minio = CShort(Ozehn(d))    '' suche erste ZEILE 12 mit TICK nach oben
@@ -594,7 +594,7 @@ Partial Public Class Form1
 
         Next
         For d As Integer = 0 To 14
-            If numUpDownArray(d).SelectedIndex > TricklerVentile - 2 Then
+            If cboVentil(d).SelectedIndex > TricklerVentile - 2 Then
                 txtArray1(d).Text = CStr(minimi)
                 txtArray3(d).Text = CStr(minio)
                 Szeit(d) = CInt(txtArray1(d).Text) : Ozehn(d) = CInt(txtArray3(d).Text)
@@ -610,9 +610,9 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub Oeffzeit_anzeigen(ByVal i As Integer)
         If txtArray2(i).Visible = True Then
-            lblArray(i).Text = CStr(Szeit(i) + Ozeit(i))
+            lblOeffzeit(i).Text = CStr(Szeit(i) + Ozeit(i))
         Else
-            lblArray(i).Text = CStr(Szeit(i))
+            lblOeffzeit(i).Text = CStr(Szeit(i))
         End If
     End Sub
 

@@ -75,7 +75,7 @@ Partial Public Class Form1
     Dim loop_gestartet As Boolean = False
     Dim loop_beendet As Boolean = True
 
-    Dim txtArray1_old(14) As short
+    Dim Szeit_vor_Loop(14) As short
     Dim SZPluswerte(4) As Int16
     Dim SZPlushandler As Int16
 
@@ -91,15 +91,15 @@ Partial Public Class Form1
     Dim Zwangspause_save As Int16
     Dim Zwangspause_bool As Boolean = False
 
-    Dim btnArray1(14) As Button
+    Dim btnMinus(14) As Button
     Dim txtArray1(14) As TextBox
-    Dim btnArray2(14) As Button
+    Dim btnPlus(14) As Button
     Dim txtAddition As TextBox
-    Dim numUpDownArray(14) As ComboBox
-    Dim checkBoxNUPArray(14) As Button
+    Dim cboVentil(14) As ComboBox
+    Dim ckbVentil(14) As Button
     Dim txtArray2(14) As TextBox
     Dim txtArray3(14) As TextBox
-    Dim lblArray(14) As Label
+    Dim lblOeffzeit(14) As Label
     Dim Bemerkungen(14) As TextBox
     Dim txtLoop(1) As TextBox
     Dim txtSZPlus(14) As TextBox
