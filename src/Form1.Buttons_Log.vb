@@ -10,7 +10,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 #Region "Timerroutinen, Counter, CheckTimer "
     Private Sub TimerVentleer2_Tick(sender As System.Object, e As System.EventArgs) Handles TimerVentleer2.Tick
-        VleerArray(2).BackColor = Somecolor(2)
+        VleerArray(2).BackColor = Ventilfarben(2)
         VleerArray(2).Image = Nothing
         VleerArray(2).Text = 3
         ' The third field is the valve number, one higher than the array index, matching the label
@@ -24,7 +24,7 @@ Partial Public Class Form1
         CheckTimer()
     End Sub
     Private Sub TimerVentleer3_Tick(sender As System.Object, e As System.EventArgs) Handles TimerVentleer3.Tick
-        VleerArray(3).BackColor = Somecolor(3)
+        VleerArray(3).BackColor = Ventilfarben(3)
         VleerArray(3).Image = Nothing
         VleerArray(3).Text = 4
         Textstring_sortiert = 100 & sk & 0 & sk & 4 & sk & 6 & sk & 5
@@ -34,7 +34,7 @@ Partial Public Class Form1
         CheckTimer()
     End Sub
     Private Sub TimerVentleer4_Tick(sender As System.Object, e As System.EventArgs) Handles TimerVentleer4.Tick
-        VleerArray(4).BackColor = Somecolor(4)
+        VleerArray(4).BackColor = Ventilfarben(4)
         VleerArray(4).Image = Nothing
         VleerArray(4).Text = 5
         Textstring_sortiert = 100 & sk & 0 & sk & 5 & sk & 6 & sk & 5
@@ -44,7 +44,7 @@ Partial Public Class Form1
         CheckTimer()
     End Sub
     Private Sub TimerVentleer5_Tick(sender As System.Object, e As System.EventArgs) Handles TimerVentleer5.Tick
-        VleerArray(5).BackColor = Somecolor(5)
+        VleerArray(5).BackColor = Ventilfarben(5)
         VleerArray(5).Image = Nothing
         VleerArray(5).Text = 6
         Textstring_sortiert = 100 & sk & 0 & sk & 6 & sk & 6 & sk & 5
@@ -54,7 +54,7 @@ Partial Public Class Form1
         CheckTimer()
     End Sub
     Private Sub TimerVentleer6_Tick(sender As System.Object, e As System.EventArgs) Handles TimerVentleer6.Tick
-        VleerArray(6).BackColor = Somecolor(6)
+        VleerArray(6).BackColor = Ventilfarben(6)
         VleerArray(6).Image = Nothing
         VleerArray(6).Text = 7
         Textstring_sortiert = 100 & sk & 0 & sk & 7 & sk & 6 & sk & 5
@@ -64,7 +64,7 @@ Partial Public Class Form1
         CheckTimer()
     End Sub
     Private Sub TimerVentleer7_Tick(sender As System.Object, e As System.EventArgs) Handles TimerVentleer7.Tick
-        VleerArray(7).BackColor = Somecolor(7)
+        VleerArray(7).BackColor = Ventilfarben(7)
         VleerArray(7).Image = Nothing
         VleerArray(7).Text = 8
         Textstring_sortiert = 100 & sk & 0 & sk & 8 & sk & 6 & sk & 5
@@ -74,7 +74,7 @@ Partial Public Class Form1
         CheckTimer()
     End Sub
     Private Sub TimerVentleer8_Tick(sender As System.Object, e As System.EventArgs) Handles TimerVentleer8.Tick
-        VleerArray(8).BackColor = Somecolor(8)
+        VleerArray(8).BackColor = Ventilfarben(8)
         VleerArray(8).Image = Nothing
         VleerArray(8).Text = 9
         Textstring_sortiert = 100 & sk & 0 & sk & 9 & sk & 6 & sk & 5
@@ -84,7 +84,7 @@ Partial Public Class Form1
         CheckTimer()
     End Sub
     Private Sub TimerVentleer9_Tick(sender As System.Object, e As System.EventArgs) Handles TimerVentleer9.Tick
-        VleerArray(9).BackColor = Somecolor(9)
+        VleerArray(9).BackColor = Ventilfarben(9)
         VleerArray(9).Image = Nothing
         VleerArray(9).Text = 10
         Textstring_sortiert = 100 & sk & 0 & sk & 10 & sk & 6 & sk & 5

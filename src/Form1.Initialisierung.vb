@@ -145,7 +145,7 @@ Partial Public Class Form1
                 .FlatAppearance.BorderSize = 0
                 .TextAlign = ContentAlignment.MiddleCenter
                 .Text = i + 1
-                .BackColor = Somecolor(i)
+                .BackColor = Ventilfarben(i)
             End With
             ' MouseDown fires on the press of any mouse button, before release. The handler
             ' therefore receives MouseEventArgs.

@@ -37,7 +37,7 @@ Partial Public Class Form1
                 .SelectionLength = 0
                 ' Unchecked valves keep the background colour, as Werte_zuweisen sets it.
                 If Vcbox(x) = True Then
-                    .BackColor = Somecolor(Vnum(x))
+                    .BackColor = Ventilfarben(Vnum(x))
                 Else
                     .BackColor = Farbe_Hintergrund
                 End If
@@ -394,7 +394,7 @@ Partial Public Class Form1
             If Vcbox(x) = False Then
                 cboVentil(x).BackColor = Farbe_Hintergrund
             Else
-                cboVentil(x).BackColor = Somecolor(Vnum(x))
+                cboVentil(x).BackColor = Ventilfarben(Vnum(x))
             End If
             txtArray1(x).Text = Szeit(x) 'Zeitzeile 1
             txtArray2(x).Text = Ozeit(x)
@@ -435,7 +435,7 @@ Partial Public Class Form1
 
         ' Needs at least ten VleerArray entries, one colour per valve index 0 to 9.
         For x = 0 To 9
-            VleerArray(x).BackColor = Somecolor(x)
+            VleerArray(x).BackColor = Ventilfarben(x)
         Next
 
         If FullHD Then
@@ -488,19 +488,19 @@ Partial Public Class Form1
                 End If
                 ' Lists TricklerVentile + 1 entries, indices 0 to TricklerVentile.
                 For automatik = 0 To TricklerVentile
-                    .Items.Add(ItemObject(automatik))
+                    .Items.Add(Ventilnamen(automatik))
                 Next
                 ' The handlers are added after the first selection, so CboVentil_Farben does not
                 ' run for it.
-                .SelectedItem = ItemObject(Vnum(x))
+                .SelectedItem = Ventilnamen(Vnum(x))
                 AddHandler .Leave, AddressOf CboVentil_Leave
                 AddHandler .SelectedIndexChanged, AddressOf CboVentil_Farben
             End With
             Dim automatikindex As Integer
-            ' automatikindex is the index the ComboBox found for ItemObject(Vnum(x)).
+            ' automatikindex is the index the ComboBox found for Ventilnamen(Vnum(x)).
             automatikindex = cboVentil(x).SelectedIndex
             If Vcbox(x) = True Then
-                cboVentil(x).BackColor = Somecolor(automatikindex)
+                cboVentil(x).BackColor = Ventilfarben(automatikindex)
             Else
                 ' At creation an unchecked valve is dark grey; Werte_zuweisen later uses
                 ' Farbe_Hintergrund instead.

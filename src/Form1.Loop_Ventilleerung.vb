@@ -477,7 +477,7 @@ Partial Public Class Form1
                             IntLeer = True
                             Exit Sub
                         Else '--
-                            VleerArray(i).BackColor = Somecolor(i)
+                            VleerArray(i).BackColor = Ventilfarben(i)
                             VleerArray(i).Image = Nothing
                             VleerArray(i).Text = CStr(i + 1)
                             Textstring_sortiert = 100 & sk & 0 & sk & CStr(i + 1) & sk & 6 & sk & 5
@@ -505,19 +505,19 @@ Partial Public Class Form1
                         ColorDialog1.AllowFullOpen = True
                         ' Presetting the current colour makes Cancel harmless. The dialog result
                         ' is not checked, and after Cancel Color still holds this value.
-                        ColorDialog1.Color = Somecolor(i)
+                        ColorDialog1.Color = Ventilfarben(i)
                         ' CustomColors takes integers in 0x00BBGGRR order, not RGB.
                         ColorDialog1.CustomColors = New Integer() {&H32CD32, &HE16941, &HA5FF, &H3C14DC, &HFF00FF, &HD7FF, &HED9564, &HCCD148, &H8080, &H578B2E, &H696969, &H3C3C3C, &HFF00, &HFF, &HFFFF, &HFF0000}
                         ColorDialog1.ShowDialog()
 
                         VleerArray(i).BackColor = ColorDialog1.Color
-                        Somecolor(i) = ColorDialog1.Color
+                        Ventilfarben(i) = ColorDialog1.Color
 
                         For vzz = 0 To Zeilen
                             ' Only ticked rows whose selection equals this valve index take the
                             ' new colour.
                             If cboVentil(vzz).SelectedIndex = i And Vcbox(vzz) Then
-                                cboVentil(vzz).BackColor = Somecolor(i)
+                                cboVentil(vzz).BackColor = Ventilfarben(i)
                             End If
                         Next
                         Exit Sub
@@ -536,7 +536,7 @@ Partial Public Class Form1
                             For j = 0 To 9
                                 If Ventleer(j) Then
                                     '--
-                                    VleerArray(j).BackColor = Somecolor(j)
+                                    VleerArray(j).BackColor = Ventilfarben(j)
                                     VleerArray(j).Image = Nothing
                                     VleerArray(j).Text = CStr(j + 1)
                                     Textstring_sortiert = 100 & sk & 0 & sk & CStr(j + 1) & sk & 6 & sk & 5
@@ -561,7 +561,7 @@ Partial Public Class Form1
                         Else '--
                             ' Ending the external run sends no command. It only resets the marks
                             ' and re-enables loop start.
-                            VleerArray(i).BackColor = Somecolor(i)
+                            VleerArray(i).BackColor = Ventilfarben(i)
                             VleerArray(i).Image = Nothing
                             VleerArray(i).Text = CStr(i + 1)
                             Ventleer(i) = False
@@ -582,7 +582,7 @@ Partial Public Class Form1
     ''' command and stops itself so it does not repeat.
     ''' </summary>
     Private Sub TimerVentleer0_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerVentleer0.Tick
-        VleerArray(0).BackColor = Somecolor(0)
+        VleerArray(0).BackColor = Ventilfarben(0)
         VleerArray(0).Image = Nothing
         VleerArray(0).Text = CStr(1)
         Textstring_sortiert = 100 & sk & 0 & sk & CStr(1) & sk & 6 & sk & 5
@@ -593,7 +593,7 @@ Partial Public Class Form1
         CheckTimer()
     End Sub
     Private Sub TimerVentleer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerVentleer1.Tick
-        VleerArray(1).BackColor = Somecolor(1)
+        VleerArray(1).BackColor = Ventilfarben(1)
         VleerArray(1).Image = Nothing
         VleerArray(1).Text = CStr(2)
         Textstring_sortiert = 100 & sk & 0 & sk & CStr(2) & sk & 6 & sk & 5

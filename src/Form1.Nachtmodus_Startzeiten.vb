@@ -219,7 +219,7 @@ Partial Public Class Form1
                 If cboVentil(IndexOfSender).SelectedIndex = k Then
                     ' An index outside 0..TricklerVentile matches no k and keeps the previous
                     ' colour.
-                    cboVentil(IndexOfSender).BackColor = Somecolor(k)
+                    cboVentil(IndexOfSender).BackColor = Ventilfarben(k)
                 End If
             Next
             Vnum(IndexOfSender) = CShort(cboVentil(IndexOfSender).SelectedIndex)
@@ -258,7 +258,7 @@ Partial Public Class Form1
             ' Neue Farben bei Index-Wechsel plus Neues Ventil (Vnum):
             For k As Integer = 0 To TricklerVentile
                 If cboVentil(IndexOfSender).SelectedIndex = k Then
-                    cboVentil(IndexOfSender).BackColor = Somecolor(k)
+                    cboVentil(IndexOfSender).BackColor = Ventilfarben(k)
                 End If
                 'Den Vergrößerten HB nur farblich behandeln!! NICHT in der Bemerkung!
                 If (cboVentil(IndexOfSender).SelectedIndex > (TricklerVentile - 3)) Then
@@ -339,7 +339,7 @@ Partial Public Class Form1
         'CheckBox Farben wechseln
         If Vcbox(IndexOfSender) = True Then
             ' Enabled rows show their valve colour, and disabled rows the neutral button colour.
-            cboVentil(IndexOfSender).BackColor = Somecolor(checkboxNUPindex)
+            cboVentil(IndexOfSender).BackColor = Ventilfarben(checkboxNUPindex)
         Else
             cboVentil(IndexOfSender).BackColor = Farbe_Buttons
         End If

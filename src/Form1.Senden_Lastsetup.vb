@@ -27,10 +27,10 @@ Partial Public Class Form1
 
             If Vcbox(i) = True Then   'Zeile ist aktiviert, ist also relevant
                 Zeilen_genutzt += 1   'Für jede genutzte Zeile wird diese Variable um 1 erhöht
-                values1 = Szeit(i) * 1000     'Ansteuerzeit
-                values2 = Szeit(i) * 1000 + Ozeit(i) * 1000 'Endzeit
-                values3 = Ozehn(i)  'Öffnungszeit in Sekunden mal 10
-                values4 = Vnum(i) + 1    'Ventilnummer (Wird in Code bei 1 beginnend abgelegt, also +1, da 0 nie als werte erlaubt ist)
+                Anfangszeit = Szeit(i) * 1000     'Ansteuerzeit
+                Endzeit = Szeit(i) * 1000 + Ozeit(i) * 1000 'Endzeit
+                Zehntelwert = Ozehn(i)  'Öffnungszeit in Sekunden mal 10
+                Ventilnummer = Vnum(i) + 1    'Ventilnummer (Wird in Code bei 1 beginnend abgelegt, also +1, da 0 nie als werte erlaubt ist)
                 ' Ozehn + 1500 is stored in a Short, so Ozehn above 31267 overflows here.
                 Zeitversatz = Ozehn(i) + 1500
                 If Vnum(i) = 10 Then 'Es ist das Autoptonventil
@@ -49,32 +49,31 @@ Partial Public Class Form1
                 If Vnum(i) > 9 Then   'Signal ist Kamera- oder Autoptonsignal
                     ' This is a 2 s pulse ending at Szeit*1000, moved later by Zeitversatz. For
                     ' example, Szeit 5 and Ozehn 0 give 3000+1500 = 4500 to 6500.
-                    values1 -= 2000   'Anfangszeit des Automatikpulses um 2 sek vorziehen
-                    values2 = values1 + 2000   'Endzeit auf Anfangszeit +2 sek setzen
+                    Anfangszeit -= 2000   'Anfangszeit des Automatikpulses um 2 sek vorziehen
+                    Endzeit = Anfangszeit + 2000   'Endzeit auf Anfangszeit +2 sek setzen
                     'Hier werden Kamerafestzeiten deklariert
                     If Vnum(i) = 12 Then 'ESC
-                        values1 += Zeitversatz
-                        values2 += Zeitversatz
-                        myLines.Add(New Line(values1 & sk & 0 & sk & values4 & sk & 1 & sk & 5))
-                        myLines.Add(New Line(values2 & sk & 0 & sk & values4 & sk & 0 & sk & 5))
+                        Anfangszeit += Zeitversatz
+                        Endzeit += Zeitversatz
+                        myLines.Add(New Line(Anfangszeit & sk & 0 & sk & Ventilnummer & sk & 1 & sk & 5))
+                        myLines.Add(New Line(Endzeit & sk & 0 & sk & Ventilnummer & sk & 0 & sk & 5))
                     End If
 
                     If Vnum(i) = 11 Then 'FOTO ROT
-                        values1 += Zeitversatz
-                        values2 += Zeitversatz
-                        myLines.Add(New Line(values1 & sk & 0 & sk & values4 & sk & 1 & sk & 5))
-                        myLines.Add(New Line(values2 & sk & 0 & sk & values4 & sk & 0 & sk & 5))
+                        Anfangszeit += Zeitversatz
+                        Endzeit += Zeitversatz
+                        myLines.Add(New Line(Anfangszeit & sk & 0 & sk & Ventilnummer & sk & 1 & sk & 5))
+                        myLines.Add(New Line(Endzeit & sk & 0 & sk & Ventilnummer & sk & 0 & sk & 5))
                     End If
 
                     ''''''''''''''''''''''''''''''''''''''''
                     'hier werden die 2 Autoptonsignale bei Kamerafoto gesetzt
                     If Vnum(i) = 10 Then 'Es ist das Autoptonventil
                         autresult = True 'Mindestens ein Autoptonsignal vorhanden
-                        values1 += Zeitversatz
-                        values2 += Zeitversatz
-                        ' Channel 11 equals values4 for a Vnum 10 row.
-                        myLines.Add(New Line(values1 & sk & 0 & sk & 11 & sk & 1 & sk & 5))
-                        myLines.Add(New Line(values2 & sk & 0 & sk & 11 & sk & 0 & sk & 5))
+                        Anfangszeit += Zeitversatz
+                        Endzeit += Zeitversatz
+                        myLines.Add(New Line(Anfangszeit & sk & 0 & sk & Ventilnummer & sk & 1 & sk & 5))
+                        myLines.Add(New Line(Endzeit & sk & 0 & sk & Ventilnummer & sk & 0 & sk & 5))
                     End If
                     '''''''''''''''''''''''''''''''''''''''''
                 End If
@@ -84,18 +83,18 @@ Partial Public Class Form1
                     If Vnum(i) < 10 Then 'Es ist eine normale Zeile
                         ' A normal row ends at Szeit*1000 + Ozeit*1000 + Ozehn - 85. For example,
                         ' Szeit 2, Ozeit 1 and Ozehn 300 give 2000 to 3215.
-                        values2 += values3 - 85   'Programm Endzeit Neu berechnen
-                        myLines.Add(New Line(values1 & sk & 0 & sk & values4 & sk & 1 & sk & 5))
-                        myLines.Add(New Line(values2 & sk & 0 & sk & values4 & sk & 0 & sk & 5))
+                        Endzeit += Zehntelwert - 85   'Programm Endzeit Neu berechnen
+                        myLines.Add(New Line(Anfangszeit & sk & 0 & sk & Ventilnummer & sk & 1 & sk & 5))
+                        myLines.Add(New Line(Endzeit & sk & 0 & sk & Ventilnummer & sk & 0 & sk & 5))
                     End If
                 Else
                     If Vnum(i) < 10 Then 'Ventiltakt
-                        values2 += values3 - 85   'Programm Endzeit Neu berechnen
+                        Endzeit += Zehntelwert - 85   'Programm Endzeit Neu berechnen
                         ' Both lines carry 0 in the fourth field, unlike the 1/0 pair above. The
                         ' row keeps its timing in the count and the sort, but it is never switched
                         ' to 1.
-                        myLines.Add(New Line(values1 & sk & 0 & sk & values4 & sk & 0 & sk & 5))
-                        myLines.Add(New Line(values2 & sk & 0 & sk & values4 & sk & 0 & sk & 5))
+                        myLines.Add(New Line(Anfangszeit & sk & 0 & sk & Ventilnummer & sk & 0 & sk & 5))
+                        myLines.Add(New Line(Endzeit & sk & 0 & sk & Ventilnummer & sk & 0 & sk & 5))
                     End If
                 End If
             End If
@@ -186,7 +185,7 @@ Partial Public Class Form1
     Private Sub TricklerGUI_Beenden() 'Dieses Programm beenden
         For i As Integer = 0 To 9
             If IntLeer = True Then
-                VleerArray(i).BackColor = Somecolor(i)
+                VleerArray(i).BackColor = Ventilfarben(i)
                 ' These 10 lines must be sent before COMPort.Close below, because OTText does
                 ' nothing on a closed port.
                 Textstring_sortiert = (100 & sk & 0 & sk & (i + 1) & sk & 6 & sk & 5)
@@ -273,25 +272,25 @@ Partial Public Class Form1
 
                 ' Each color is stored as one ARGB integer per line, ten in all.
                 Dim col As String = datei.ReadLine
-                Somecolor(0) = Color.FromArgb(CInt(col))
+                Ventilfarben(0) = Color.FromArgb(CInt(col))
                 col = datei.ReadLine
-                Somecolor(1) = Color.FromArgb(CInt(col))
+                Ventilfarben(1) = Color.FromArgb(CInt(col))
                 col = datei.ReadLine
-                Somecolor(2) = Color.FromArgb(CInt(col))
+                Ventilfarben(2) = Color.FromArgb(CInt(col))
                 col = datei.ReadLine
-                Somecolor(3) = Color.FromArgb(CInt(col))
+                Ventilfarben(3) = Color.FromArgb(CInt(col))
                 col = datei.ReadLine
-                Somecolor(4) = Color.FromArgb(CInt(col))
+                Ventilfarben(4) = Color.FromArgb(CInt(col))
                 col = datei.ReadLine
-                Somecolor(5) = Color.FromArgb(CInt(col))
+                Ventilfarben(5) = Color.FromArgb(CInt(col))
                 col = datei.ReadLine
-                Somecolor(6) = Color.FromArgb(CInt(col))
+                Ventilfarben(6) = Color.FromArgb(CInt(col))
                 col = datei.ReadLine
-                Somecolor(7) = Color.FromArgb(CInt(col))
+                Ventilfarben(7) = Color.FromArgb(CInt(col))
                 col = datei.ReadLine
-                Somecolor(8) = Color.FromArgb(CInt(col))
+                Ventilfarben(8) = Color.FromArgb(CInt(col))
                 col = datei.ReadLine
-                Somecolor(9) = Color.FromArgb(CInt(col))
+                Ventilfarben(9) = Color.FromArgb(CInt(col))
                 '###########################################################################
                 HSyncToolStripMenuItem.Checked = CBool(datei.ReadLine)
                 ASyncToolStripMenuItem.Checked = CBool(datei.ReadLine)

@@ -162,7 +162,7 @@ Partial Public Class Form1
         ' Default device order for a new setup. Vnum 10 is the camera trigger row.
         Vnum = {0, 1, 2, 3, 4, 5, 6, 7, 8, 9, 11, 12, 10, 0, 0}
         Vcbox = {True, True, True, True, True, True, True, True, True, True, True, True, True, False, False}
-        Somecolor = {Color.LimeGreen, Color.RoyalBlue, Color.Orange, Color.Crimson, Color.Magenta, Color.Gold, Color.CornflowerBlue, Color.MediumTurquoise, Color.Olive, Color.SeaGreen, Color.Bisque, Color.Beige, Color.Beige}
+        Ventilfarben = {Color.LimeGreen, Color.RoyalBlue, Color.Orange, Color.Crimson, Color.Magenta, Color.Gold, Color.CornflowerBlue, Color.MediumTurquoise, Color.Olive, Color.SeaGreen, Color.Bisque, Color.Beige, Color.Beige}
         ' The first row past the visible ones is forced to be the camera trigger, but only while
         ' fewer than 12 rows are shown.
         If Zeilen_visible < 12 Then
@@ -265,34 +265,34 @@ Partial Public Class Form1
 
                     ' Colours are stored as ARGB integers taken from the VleerArray backgrounds.
                     ' Only the first ten colours are read back.
-                    Somecolor(0) = Color.FromArgb(CInt(Farbeins))
+                    Ventilfarben(0) = Color.FromArgb(CInt(Farbeins))
                     Dim Farbezwei As String = (file.ReadLine)
 
-                    Somecolor(1) = Color.FromArgb(CInt(Farbezwei))
+                    Ventilfarben(1) = Color.FromArgb(CInt(Farbezwei))
                     Dim Farbedrei As String = (file.ReadLine)
 
-                    Somecolor(2) = Color.FromArgb(CInt(Farbedrei))
+                    Ventilfarben(2) = Color.FromArgb(CInt(Farbedrei))
                     Dim Farbevier As String = (file.ReadLine)
 
-                    Somecolor(3) = Color.FromArgb(CInt(Farbevier))
+                    Ventilfarben(3) = Color.FromArgb(CInt(Farbevier))
                     Dim Farbefuenf As String = (file.ReadLine)
 
-                    Somecolor(4) = Color.FromArgb(CInt(Farbefuenf))
+                    Ventilfarben(4) = Color.FromArgb(CInt(Farbefuenf))
                     Dim Farbesechs As String = (file.ReadLine)
 
-                    Somecolor(5) = Color.FromArgb(CInt(Farbesechs))
+                    Ventilfarben(5) = Color.FromArgb(CInt(Farbesechs))
                     Dim Farbesieben As String = (file.ReadLine)
 
-                    Somecolor(6) = Color.FromArgb(CInt(Farbesieben))
+                    Ventilfarben(6) = Color.FromArgb(CInt(Farbesieben))
                     Dim Farbeacht As String = (file.ReadLine)
 
-                    Somecolor(7) = Color.FromArgb(CInt(Farbeacht))
+                    Ventilfarben(7) = Color.FromArgb(CInt(Farbeacht))
                     Dim Farbeneun As String = (file.ReadLine)
 
-                    Somecolor(8) = Color.FromArgb(CInt(Farbeneun))
+                    Ventilfarben(8) = Color.FromArgb(CInt(Farbeneun))
                     Dim Farbezehn As String = (file.ReadLine)
 
-                    Somecolor(9) = Color.FromArgb(CInt(Farbezehn))
+                    Ventilfarben(9) = Color.FromArgb(CInt(Farbezehn))
                     ''' END
 
                     HSyncToolStripMenuItem.Checked = CBool(file.ReadLine)
@@ -439,19 +439,19 @@ Partial Public Class Form1
         For h = 0 To 14    ' 14 relevante Zeilen
             If Vcbox(h) = True Then
                 Zeilen_genutzt += CShort(1)
-                values1 = Szeit(h)
+                Anfangszeit = Szeit(h)
                 ' Closing time is the last millisecond of the opening. Example: start 100 and open
                 ' 80 give on at 100 and off at 179.
-                values2 = Szeit(h) + Ozeit(h) - 1
-                values3 = Ozehn(h) + 870
+                Endzeit = Szeit(h) + Ozeit(h) - 1
+                Zehntelwert = Ozehn(h) + 870
                 ' Port numbers are one higher than the row's Vnum.
-                values4 = CShort(Vnum(h) + 1)
+                Ventilnummer = CShort(Vnum(h) + 1)
                 Dim CCC As Short = CShort(Ozehn(h))
                 ' ===================================================================
                 If TricklerVentile = 12 Then    ' es wurde auf den neuen 3009 upgradet
                     ' Rows above 9 only get a short pulse that switches off one step after it
                     ' switches on.
-                    If Vnum(h) > 9 Then values2 = values1 + 1    ' Ventil ON
+                    If Vnum(h) > 9 Then Endzeit = Anfangszeit + 1    ' Ventil ON
                     If Vnum(h) = 10 Then            ' es ist das Kamera-Ventil anzusteuern
                         Foto_mit_Port = True
                         If ASyncToolStripMenuItem.Checked() = True Then
@@ -459,9 +459,9 @@ Partial Public Class Form1
                             ' includes the flash span from Hilfszeiten. Otherwise only Kameralag
                             ' is used. Negative results are clamped to 0. If several rows have
                             ' Vnum 10, the last one sets Kamerazeit.
-                            Kamerazeit = values1 - Kameralag_save    ' Kamerazeit für Ablauf berechnen
+                            Kamerazeit = Anfangszeit - Kameralag_save    ' Kamerazeit für Ablauf berechnen
                         Else
-                            Kamerazeit = values1 - Kameralag
+                            Kamerazeit = Anfangszeit - Kameralag
                         End If
                         If Kamerazeit < 0 Then Kamerazeit = 0
                     End If
@@ -469,22 +469,22 @@ Partial Public Class Form1
                 ' ====================================================================
                 If TricklerVentile = 12 Then    ' neuer 3009 mit DUO-ZUSATZMODUL
                     If Vnum(h) > 9 Then
-                        values2 = values1 + 1    ' es müssen 2 Ventile vor- oder entlüftet werden
-                        myList.Add(New Line(CStr(values1) & sk & CStr(CCC) & sk & CStr(values4) & sk & CStr(1) & sk & CStr(5)))
-                        myList.Add(New Line(CStr(values2) & sk & CStr(0) & sk & CStr(values4) & sk & CStr(0) & sk & CStr(5)))
+                        Endzeit = Anfangszeit + 1    ' es müssen 2 Ventile vor- oder entlüftet werden
+                        myList.Add(New Line(CStr(Anfangszeit) & sk & CStr(CCC) & sk & CStr(Ventilnummer) & sk & CStr(1) & sk & CStr(5)))
+                        myList.Add(New Line(CStr(Endzeit) & sk & CStr(0) & sk & CStr(Ventilnummer) & sk & CStr(0) & sk & CStr(5)))
                         If Vnum(h) = 10 Then    ' es ist das Kamera-Ventil anzusteuern
                             Foto_mit_Port = True
                             ' The camera row also switches port 11 with the same timing. It counts
                             ' as an extra used row.
-                            myList.Add(New Line(CStr(values1) & sk & CStr(CCC) & sk & CStr(11) & sk & CStr(1) & sk & CStr(5)))
-                            myList.Add(New Line(CStr(values2) & sk & CStr(0) & sk & CStr(11) & sk & CStr(0) & sk & CStr(5)))
+                            myList.Add(New Line(CStr(Anfangszeit) & sk & CStr(CCC) & sk & CStr(11) & sk & CStr(1) & sk & CStr(5)))
+                            myList.Add(New Line(CStr(Endzeit) & sk & CStr(0) & sk & CStr(11) & sk & CStr(0) & sk & CStr(5)))
                             Zeilen_genutzt += CShort(1)    ' und auch in die Zählung einbeziehen!
                         End If
                     End If
                     If Vnum(h) < 10 Then
-                        myList.Add(New Line(CStr(values1) & sk & "000" & sk & CStr(values4) & sk &
+                        myList.Add(New Line(CStr(Anfangszeit) & sk & "000" & sk & CStr(Ventilnummer) & sk &
                                             CStr(1) & sk & CStr(5)))
-                        myList.Add(New Line(CStr(values2) & sk & CStr(values3) & sk & CStr(values4) & sk &
+                        myList.Add(New Line(CStr(Endzeit) & sk & CStr(Zehntelwert) & sk & CStr(Ventilnummer) & sk &
                                                    CStr(0) & sk & CStr(5)))
                     End If
 

@@ -31,17 +31,17 @@ Partial Public Class Form1
     ''' </summary>
     Dim linie As String() = IO.File.ReadAllLines("languages/TR-10_txt.dat")
     Dim Vnum(14) As Short                       ' Vnum(4) beinhaltet die Ventilnummer der 5. Zeile mit SOV
-    Dim ItemObject(TricklerVentile) As String
+    Dim Ventilnamen(TricklerVentile) As String
     Dim Vcbox(14) As Boolean
-    Dim Somecolor(TricklerVentile) As Color
+    Dim Ventilfarben(TricklerVentile) As Color
     Dim Farbe_Hintergrund, Farbe_Vordergrund, Farbe_Textbox, Farbe_Textfeld, Farbe_TextKommentar, Farbe_Blitz As Color
     Dim Farbe_Buttons As Color
     Dim Farbe_Zeiten As Color
     Dim Farbe_BtnVGR As Color
 
     Public Textstring_sortiert As String
-    Dim values1, values2, values3 As Integer
-    Dim values4 As Int16
+    Dim Anfangszeit, Endzeit, Zehntelwert As Integer
+    Dim Ventilnummer As Int16
     Dim MaxBlitzTime As Integer
 
     Dim Zeilen_genutzt As Int16 = 0
@@ -212,14 +212,14 @@ Partial Public Class Form1
 
         ' Row index to valve number. Rows 7 to 14 start on valve 0.
         Vnum = New Short() {0, 1, 2, 3, 4, 5, 6, 0, 0, 0, 0, 0, 0, 0, 0}
-        ' 13 entries for indices 0 to TricklerVentile. Somecolor and VleerArray use the same
+        ' 13 entries for indices 0 to TricklerVentile. Ventilfarben and VleerArray use the same
         ' bound.
-        ItemObject = New String() {"1", "2", "3", "4", "5", "6", "7", "8", "9", "10", linie(58), linie(59), linie(60)}
+        Ventilnamen = New String() {"1", "2", "3", "4", "5", "6", "7", "8", "9", "10", linie(58), linie(59), linie(60)}
         Vcbox = New Boolean() {True, True, True, True, True, True, True, True, True, True, True, True, True, False, False}
         Kameraport = 15
 
 
-        Somecolor = New Color() {Color.LimeGreen, Color.RoyalBlue, Color.Orange, Color.Crimson,
+        Ventilfarben = New Color() {Color.LimeGreen, Color.RoyalBlue, Color.Orange, Color.Crimson,
                                   Color.Magenta, Color.Gold, Color.White, Color.White, Color.White,
                                   Color.White, Color.Bisque, Color.Beige, Color.Beige}
         ' ===================== FORMAT UND SCHRIFTGROESSE   ===================
