@@ -75,7 +75,7 @@ Partial Class Form1
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
         Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog()
         Me.BlablaToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
+        Me.TimerLoop = New System.Windows.Forms.Timer(Me.components)
         Me.TimerVentleer0 = New System.Windows.Forms.Timer(Me.components)
         Me.TimerConnect = New System.Windows.Forms.Timer(Me.components)
         Me.COMPort = New System.IO.Ports.SerialPort(Me.components)
@@ -216,9 +216,9 @@ Partial Class Form1
         Me.BlablaToolStripMenuItem.Size = New System.Drawing.Size(64, 25)
         Me.BlablaToolStripMenuItem.Text = "blabla"
         '
-        'Timer1
+        'TimerLoop
         '
-        Me.Timer1.Interval = 1
+        Me.TimerLoop.Interval = 1
         '
         'TimerVentleer0
         '
@@ -305,7 +305,7 @@ Partial Class Form1
     Friend WithEvents ASyncToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents BlablaToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents OptionenToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents Timer1 As Timer
+    Friend WithEvents TimerLoop As Timer
     Friend WithEvents TimerVentleer0 As Timer
     Friend WithEvents COMPortToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents DatenToolStripMenuItem As ToolStripMenuItem

@@ -470,7 +470,7 @@ Partial Public Class Form1
     Private Sub Start_Ventilblock()
 
         Dim x As Integer
-        Dim automatik As Integer
+        Dim v As Integer
         For x = 0 To Zeilen
             cboVentil(x) = New ComboBox()
             With cboVentil(x)
@@ -487,8 +487,8 @@ Partial Public Class Form1
                     .Visible = False
                 End If
                 ' Lists TricklerVentile + 1 entries, indices 0 to TricklerVentile.
-                For automatik = 0 To TricklerVentile
-                    .Items.Add(Ventilnamen(automatik))
+                For v = 0 To TricklerVentile
+                    .Items.Add(Ventilnamen(v))
                 Next
                 ' The handlers are added after the first selection, so CboVentil_Farben does not
                 ' run for it.
@@ -496,11 +496,11 @@ Partial Public Class Form1
                 AddHandler .Leave, AddressOf CboVentil_Leave
                 AddHandler .SelectedIndexChanged, AddressOf CboVentil_Farben
             End With
-            Dim automatikindex As Integer
-            ' automatikindex is the index the ComboBox found for Ventilnamen(Vnum(x)).
-            automatikindex = cboVentil(x).SelectedIndex
+            Dim Ventilindex As Integer
+            ' Ventilindex is the index the ComboBox found for Ventilnamen(Vnum(x)).
+            Ventilindex = cboVentil(x).SelectedIndex
             If Vcbox(x) = True Then
-                cboVentil(x).BackColor = Ventilfarben(automatikindex)
+                cboVentil(x).BackColor = Ventilfarben(Ventilindex)
             Else
                 ' At creation an unchecked valve is dark grey; Werte_zuweisen later uses
                 ' Farbe_Hintergrund instead.
@@ -537,8 +537,7 @@ Partial Public Class Form1
     Private Sub Start_StartzeitBlock()
 
         Dim x As Integer
-        Dim Erzeug As Integer = Zeilen
-        For x = 0 To Erzeug
+        For x = 0 To Zeilen
             btnMinus(x) = New Button()
             With btnMinus(x)
                 .Parent = Me
@@ -559,7 +558,7 @@ Partial Public Class Form1
 
         Next
 
-        For x = 0 To Erzeug
+        For x = 0 To Zeilen
             txtArray1(x) = New TextBox()
             With txtArray1(x)
                 .Parent = Me
@@ -591,7 +590,7 @@ Partial Public Class Form1
             End If
         Next
 
-        For x = 0 To Erzeug
+        For x = 0 To Zeilen
             btnPlus(x) = New Button()
             With btnPlus(x)
                 .Parent = Me

@@ -260,12 +260,12 @@ Partial Public Class Form1
             loop_gestartet = True
             loop_beendet = False
             btnLoopStop.Enabled = True
-            Timer1.Start()
+            TimerLoop.Start()
         End If
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Timer1.Stop()
+    Private Sub TimerLoop_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerLoop.Tick
+        TimerLoop.Stop()
         ' One run per picture, as the Auslösen button fires it; Stop sets loop_beendet.
         Do
             btnAuslösen.PerformClick()

@@ -291,14 +291,14 @@ Partial Public Class Form1
     Private Sub CkbVentil_clicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         '     Identifiziert NUP und cbox
-        Dim cBoxArray As Button = CType(sender, Button)
+        Dim clickedButton As Button = CType(sender, Button)
 
         ' Toggles a row on or off. Vcbox holds the state and picks the button image, 3 for off and
         ' 2 for on.
         Dim IndexOfSender As Integer = -1
 
         For i As Integer = LBound(ckbVentil) To UBound(ckbVentil)
-            If ckbVentil(i) Is cBoxArray Then
+            If ckbVentil(i) Is clickedButton Then
                 IndexOfSender = i
                 Exit For
             End If
@@ -334,12 +334,10 @@ Partial Public Class Form1
             End If
         End If
 
-        Dim checkboxNUPindex As Integer = cboVentil(IndexOfSender).SelectedIndex
-
         'CheckBox Farben wechseln
         If Vcbox(IndexOfSender) = True Then
             ' Enabled rows show their valve colour, and disabled rows the neutral button colour.
-            cboVentil(IndexOfSender).BackColor = Ventilfarben(checkboxNUPindex)
+            cboVentil(IndexOfSender).BackColor = Ventilfarben(cboVentil(IndexOfSender).SelectedIndex)
         Else
             cboVentil(IndexOfSender).BackColor = Farbe_Buttons
         End If
@@ -351,16 +349,16 @@ Partial Public Class Form1
     Private Sub BtnMinus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         '     Identifiziert NUP und cbox
-        Dim cBoxArray As Button = CType(sender, Button)
+        Dim clickedButton As Button = CType(sender, Button)
         ' Lowers the row's start time by the txtAddition step, then keeps it and any ASync-linked
         ' rows at 0 or above.
         Dim IndexOfSender As Integer = -1
         ' txtAddition must hold a whole number within Short range, because it is the step applied
         ' by this button.
-        Dim prefillbutton As Short = CShort(txtAddition.Text)
+        Dim Schritt As Short = CShort(txtAddition.Text)
 
         For i As Integer = LBound(btnMinus) To UBound(btnMinus)
-            If btnMinus(i) Is cBoxArray Then
+            If btnMinus(i) Is clickedButton Then
                 IndexOfSender = i
                 ' OldValue is captured before any change so the Leave handler can detect an edit.
                 OldValue(i) = CShort(Szeit(i))
@@ -370,7 +368,7 @@ Partial Public Class Form1
 
         If IndexOfSender >= 0 Then
 
-            txtArray1(IndexOfSender).Text = CStr(CDbl(txtArray1(IndexOfSender).Text) - prefillbutton)
+            txtArray1(IndexOfSender).Text = CStr(CDbl(txtArray1(IndexOfSender).Text) - Schritt)
             ' HSync reacts only to rows set to valve index TricklerVentile - 2, the same index
             ' that drives the ASync shift below.
             If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
@@ -384,7 +382,7 @@ Partial Public Class Form1
                 ' With TricklerVentile = 8, editing an index-6 row also moves rows set to 7 or 8.
                 For i As Integer = 0 To 14
                     If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
-                        txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) - prefillbutton)
+                        txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) - Schritt)
                         Szeit(i) = CInt(txtArray1(i).Text)
                     End If
                 Next
@@ -434,13 +432,13 @@ Partial Public Class Form1
     Private Sub BtnMinus_leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         '     Identifiziert NUP und cbox
-        Dim cBoxArray As Button = CType(sender, Button)
+        Dim clickedButton As Button = CType(sender, Button)
         ' Runs when the minus button loses focus. It clamps again, refreshes the label and
         ' compares with the value captured at click time.
         Dim IndexOfSender As Integer = -1
 
         For i As Integer = LBound(btnMinus) To UBound(btnMinus)
-            If btnMinus(i) Is cBoxArray Then
+            If btnMinus(i) Is clickedButton Then
                 IndexOfSender = i
                 Exit For
             End If
@@ -698,14 +696,14 @@ Partial Public Class Form1
     Private Sub BtnPlus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         '-----     Identifiziert NUP und cbox -----------
-        Dim cBoxArray As Button = CType(sender, Button)
+        Dim clickedButton As Button = CType(sender, Button)
         ' Raises the start time by the txtAddition step and applies the same HSync and ASync
         ' linkage as BtnMinus_Click.
         Dim IndexOfSender As Integer = -1
-        Dim prefillbutton As Short = CShort(txtAddition.Text)
+        Dim Schritt As Short = CShort(txtAddition.Text)
 
         For i As Integer = LBound(btnPlus) To UBound(btnPlus)
-            If btnPlus(i) Is cBoxArray Then
+            If btnPlus(i) Is clickedButton Then
                 IndexOfSender = i
                 OldValue(i) = CShort(Szeit(i))
                 Exit For
@@ -713,7 +711,7 @@ Partial Public Class Form1
         Next i
 
         If IndexOfSender >= 0 Then
-            txtArray1(IndexOfSender).Text = CStr(CDbl(txtArray1(IndexOfSender).Text) + prefillbutton)
+            txtArray1(IndexOfSender).Text = CStr(CDbl(txtArray1(IndexOfSender).Text) + Schritt)
 
             If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And HSyncToolStripMenuItem.Checked = True Then
                 HBZeit_Vergleich()
@@ -722,7 +720,7 @@ Partial Public Class Form1
             If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
                 For i As Integer = 0 To 14
                     If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
-                        txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) + prefillbutton)
+                        txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) + Schritt)
                         Szeit(i) = CInt(txtArray1(i).Text)
                         Oeffzeit_anzeigen(i)
                     End If

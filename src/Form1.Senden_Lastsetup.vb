@@ -6,13 +6,13 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Sub AllesSenden()         'Hier werden alle Pulse für einen kompletten Durchlauf gesendet
-        Dim autresult As Boolean
+        Dim Autopton_gefunden As Boolean
         Dim Zeitversatz As Short
         PufferString = ""
         Dim myLines As New List(Of Line)
 #Region "Durchlauf 1"
         Zeilen_genutzt = 0 'Zeilen die genutzt werden initialisieren
-        autresult = False
+        Autopton_gefunden = False
         ' Rows 0 to 14 are read, so every per-row array needs at least 15 entries.
         For i As Integer = 0 To 14
             ' This check runs before anything is sent. One bad row aborts the whole run, and no
@@ -34,7 +34,7 @@ Partial Public Class Form1
                 ' Ozehn + 1500 is stored in a Short, so Ozehn above 31267 overflows here.
                 Zeitversatz = Ozehn(i) + 1500
                 If Vnum(i) = 10 Then 'Es ist das Autoptonventil
-                    autresult = True 'Es wurde ein Autoptonsignal gefunden. Es ist also alles OK
+                    Autopton_gefunden = True 'Es wurde ein Autoptonsignal gefunden. Es ist also alles OK
                     If ASyncToolStripMenuItem.Checked = True Then
                         ' ASync uses the saved lag instead of the current Kameralag.
                         Kamerazeit = Szeit(i) - Kameralag_save 'die Kamerazeit=Zeit des Autopton Impuls minus Kameralaufzeit
@@ -69,7 +69,7 @@ Partial Public Class Form1
                     ''''''''''''''''''''''''''''''''''''''''
                     'hier werden die 2 Autoptonsignale bei Kamerafoto gesetzt
                     If Vnum(i) = 10 Then 'Es ist das Autoptonventil
-                        autresult = True 'Mindestens ein Autoptonsignal vorhanden
+                        Autopton_gefunden = True 'Mindestens ein Autoptonsignal vorhanden
                         Anfangszeit += Zeitversatz
                         Endzeit += Zeitversatz
                         myLines.Add(New Line(Anfangszeit & sk & 0 & sk & Ventilnummer & sk & 1 & sk & 5))
@@ -104,7 +104,7 @@ Partial Public Class Form1
 
 #Region "Autoptonsignal fehlt?"
         ' hier werden die Zeilen ausgewertet, ob ein oder mehrere autoptonsignale vorhanden sind
-        If autresult = False Then 'Fehler 
+        If Autopton_gefunden = False Then 'Fehler 
             Nachrichten.AppendText(vbCrLf & linie(17))
             Call Buttons_Grey()
             If Ausl_U_Fotosetup = False Then
@@ -198,9 +198,6 @@ Partial Public Class Form1
         Directory.SetCurrentDirectory(verzeichnis)
         Directory.SetCurrentDirectory("setup")
 
-        Dim fd As New SaveFileDialog
-        fd.InitialDirectory = "setup"
-        fd.DefaultExt = "txt"
 
         COMPort.Close()
         Try
@@ -224,9 +221,6 @@ Partial Public Class Form1
             ' If the file is missing, a new setup is created and the method ends. If an exception
             ' occurs instead, the method goes on to the second block.
             If File.Exists("LASTSETUP.txt") Then
-                Dim fd As New OpenFileDialog
-                fd.InitialDirectory = "setup"
-                fd.Filter = "Textfile |*.txt"
                 Dim datei As New StreamReader("LASTSETUP.txt")
                 Pfad = datei.ReadLine
                 filename = datei.ReadLine
@@ -271,26 +265,16 @@ Partial Public Class Form1
                 Next
 
                 ' Each color is stored as one ARGB integer per line, ten in all.
-                Dim col As String = datei.ReadLine
-                Ventilfarben(0) = Color.FromArgb(CInt(col))
-                col = datei.ReadLine
-                Ventilfarben(1) = Color.FromArgb(CInt(col))
-                col = datei.ReadLine
-                Ventilfarben(2) = Color.FromArgb(CInt(col))
-                col = datei.ReadLine
-                Ventilfarben(3) = Color.FromArgb(CInt(col))
-                col = datei.ReadLine
-                Ventilfarben(4) = Color.FromArgb(CInt(col))
-                col = datei.ReadLine
-                Ventilfarben(5) = Color.FromArgb(CInt(col))
-                col = datei.ReadLine
-                Ventilfarben(6) = Color.FromArgb(CInt(col))
-                col = datei.ReadLine
-                Ventilfarben(7) = Color.FromArgb(CInt(col))
-                col = datei.ReadLine
-                Ventilfarben(8) = Color.FromArgb(CInt(col))
-                col = datei.ReadLine
-                Ventilfarben(9) = Color.FromArgb(CInt(col))
+                Ventilfarben(0) = Color.FromArgb(CInt(datei.ReadLine))
+                Ventilfarben(1) = Color.FromArgb(CInt(datei.ReadLine))
+                Ventilfarben(2) = Color.FromArgb(CInt(datei.ReadLine))
+                Ventilfarben(3) = Color.FromArgb(CInt(datei.ReadLine))
+                Ventilfarben(4) = Color.FromArgb(CInt(datei.ReadLine))
+                Ventilfarben(5) = Color.FromArgb(CInt(datei.ReadLine))
+                Ventilfarben(6) = Color.FromArgb(CInt(datei.ReadLine))
+                Ventilfarben(7) = Color.FromArgb(CInt(datei.ReadLine))
+                Ventilfarben(8) = Color.FromArgb(CInt(datei.ReadLine))
+                Ventilfarben(9) = Color.FromArgb(CInt(datei.ReadLine))
                 '###########################################################################
                 HSyncToolStripMenuItem.Checked = CBool(datei.ReadLine)
                 ASyncToolStripMenuItem.Checked = CBool(datei.ReadLine)

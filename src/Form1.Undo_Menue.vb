@@ -90,36 +90,36 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Computes the span between the earliest and latest start time of the checked flash rows (list
-    ''' index above 9) and shows a matching exposure time. Example: flashes at 300 and 450 give Hilf
-    ''' = 150, shown as "1/6".
+    ''' index above 9) and shows a matching exposure time. Example: flashes at 300 and 450 give
+    ''' Blitzspanne = 150, shown as "1/6".
     ''' </summary>
     Private Sub Hilfszeiten()
         ' The 6000 defaults keep unused rows from winning the Min, and the zero defaults of
-        ' kleinWert keep them from winning the Max. If no row qualifies, mini stays 6000 and maxi
-        ' 0, so Hilf is negative and shows "----".
-        Dim initWert As Short() = {6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000}
-        Dim kleinWert(14) As Short
+        ' Startzeiten_Max keep them from winning the Max. If no row qualifies, Erster_Blitz stays
+        ' 6000 and Letzter_Blitz 0, so Blitzspanne is negative and shows "----".
+        Dim Startzeiten_Min As Short() = {6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000, 6000}
+        Dim Startzeiten_Max(14) As Short
         ' Starts again from Kameralag on every call, so repeated calls do not add the span twice.
         Kameralag_save = Kameralag
         For j = 0 To 14
             If cboVentil(j).SelectedIndex > 9 And Vcbox(j) = True Then ' Zeile 10 ist Fotoauslösung
                 If Szeit(j) > 0 Then
-                    initWert(j) = CShort(Szeit(j)) ' Initialwerte zuweisen
-                    kleinWert(j) = CShort(Szeit(j))
+                    Startzeiten_Min(j) = CShort(Szeit(j)) ' Initialwerte zuweisen
+                    Startzeiten_Max(j) = CShort(Szeit(j))
                 End If
             End If
 
         Next
-        Dim mini, maxi As Short
-        mini = initWert.Min
-        maxi = kleinWert.Max
-        MaxBlitzTime = maxi
-        Dim Hilf As Short
-        Hilf = maxi - mini
-        Kameralag_save += Hilf
+        Dim Erster_Blitz, Letzter_Blitz As Short
+        Erster_Blitz = Startzeiten_Min.Min
+        Letzter_Blitz = Startzeiten_Max.Max
+        MaxBlitzTime = Letzter_Blitz
+        Dim Blitzspanne As Short
+        Blitzspanne = Letzter_Blitz - Erster_Blitz
+        Kameralag_save += Blitzspanne
 
         ' Select Case takes the first matching case, so exactly 80 shows "1/10".
-        Select Case Hilf
+        Select Case Blitzspanne
             Case Is <= 6
                 lblHilfszeiten.Text = "----"
             Case 7 To 8
@@ -261,38 +261,18 @@ Partial Public Class Form1
                     Next
 
                     ''' Farben auslesen:
-                    Dim Farbeins As String = (file.ReadLine)
-
                     ' Colours are stored as ARGB integers taken from the VleerArray backgrounds.
                     ' Only the first ten colours are read back.
-                    Ventilfarben(0) = Color.FromArgb(CInt(Farbeins))
-                    Dim Farbezwei As String = (file.ReadLine)
-
-                    Ventilfarben(1) = Color.FromArgb(CInt(Farbezwei))
-                    Dim Farbedrei As String = (file.ReadLine)
-
-                    Ventilfarben(2) = Color.FromArgb(CInt(Farbedrei))
-                    Dim Farbevier As String = (file.ReadLine)
-
-                    Ventilfarben(3) = Color.FromArgb(CInt(Farbevier))
-                    Dim Farbefuenf As String = (file.ReadLine)
-
-                    Ventilfarben(4) = Color.FromArgb(CInt(Farbefuenf))
-                    Dim Farbesechs As String = (file.ReadLine)
-
-                    Ventilfarben(5) = Color.FromArgb(CInt(Farbesechs))
-                    Dim Farbesieben As String = (file.ReadLine)
-
-                    Ventilfarben(6) = Color.FromArgb(CInt(Farbesieben))
-                    Dim Farbeacht As String = (file.ReadLine)
-
-                    Ventilfarben(7) = Color.FromArgb(CInt(Farbeacht))
-                    Dim Farbeneun As String = (file.ReadLine)
-
-                    Ventilfarben(8) = Color.FromArgb(CInt(Farbeneun))
-                    Dim Farbezehn As String = (file.ReadLine)
-
-                    Ventilfarben(9) = Color.FromArgb(CInt(Farbezehn))
+                    Ventilfarben(0) = Color.FromArgb(CInt(file.ReadLine))
+                    Ventilfarben(1) = Color.FromArgb(CInt(file.ReadLine))
+                    Ventilfarben(2) = Color.FromArgb(CInt(file.ReadLine))
+                    Ventilfarben(3) = Color.FromArgb(CInt(file.ReadLine))
+                    Ventilfarben(4) = Color.FromArgb(CInt(file.ReadLine))
+                    Ventilfarben(5) = Color.FromArgb(CInt(file.ReadLine))
+                    Ventilfarben(6) = Color.FromArgb(CInt(file.ReadLine))
+                    Ventilfarben(7) = Color.FromArgb(CInt(file.ReadLine))
+                    Ventilfarben(8) = Color.FromArgb(CInt(file.ReadLine))
+                    Ventilfarben(9) = Color.FromArgb(CInt(file.ReadLine))
                     ''' END
 
                     HSyncToolStripMenuItem.Checked = CBool(file.ReadLine)
@@ -446,7 +426,6 @@ Partial Public Class Form1
                 Zehntelwert = Ozehn(h) + 870
                 ' Port numbers are one higher than the row's Vnum.
                 Ventilnummer = CShort(Vnum(h) + 1)
-                Dim CCC As Short = CShort(Ozehn(h))
                 ' ===================================================================
                 If TricklerVentile = 12 Then    ' es wurde auf den neuen 3009 upgradet
                     ' Rows above 9 only get a short pulse that switches off one step after it
@@ -470,13 +449,13 @@ Partial Public Class Form1
                 If TricklerVentile = 12 Then    ' neuer 3009 mit DUO-ZUSATZMODUL
                     If Vnum(h) > 9 Then
                         Endzeit = Anfangszeit + 1    ' es müssen 2 Ventile vor- oder entlüftet werden
-                        myList.Add(New Line(CStr(Anfangszeit) & sk & CStr(CCC) & sk & CStr(Ventilnummer) & sk & CStr(1) & sk & CStr(5)))
+                        myList.Add(New Line(CStr(Anfangszeit) & sk & CStr(Ozehn(h)) & sk & CStr(Ventilnummer) & sk & CStr(1) & sk & CStr(5)))
                         myList.Add(New Line(CStr(Endzeit) & sk & CStr(0) & sk & CStr(Ventilnummer) & sk & CStr(0) & sk & CStr(5)))
                         If Vnum(h) = 10 Then    ' es ist das Kamera-Ventil anzusteuern
                             Foto_mit_Port = True
                             ' The camera row also switches port 11 with the same timing. It counts
                             ' as an extra used row.
-                            myList.Add(New Line(CStr(Anfangszeit) & sk & CStr(CCC) & sk & CStr(11) & sk & CStr(1) & sk & CStr(5)))
+                            myList.Add(New Line(CStr(Anfangszeit) & sk & CStr(Ozehn(h)) & sk & CStr(11) & sk & CStr(1) & sk & CStr(5)))
                             myList.Add(New Line(CStr(Endzeit) & sk & CStr(0) & sk & CStr(11) & sk & CStr(0) & sk & CStr(5)))
                             Zeilen_genutzt += CShort(1)    ' und auch in die Zählung einbeziehen!
                         End If
@@ -584,19 +563,19 @@ Partial Public Class Form1
     ''' values are 0.
     ''' </summary>
     Private Sub HBZeit_Vergleich()
-        Dim minimi, minio As Short
+        Dim Kamera_Startzeit, Kamera_Zehntel As Short
         For d As Integer = 0 To 14
             If cboVentil(d).SelectedIndex = TricklerVentile - 2 Then
                 ' A box in entry that holds no number gives its stored time.
-                If IsNumeric(txtArray1(d).Text) Then minimi = CShort(txtArray1(d).Text) Else minimi = CShort(Szeit(d))    '' suche erste ZEILE 12 mit TICK nach oben
-                If IsNumeric(txtArray3(d).Text) Then minio = CShort(txtArray3(d).Text) Else minio = CShort(Ozehn(d))    '' suche erste ZEILE 12 mit TICK nach oben
+                If IsNumeric(txtArray1(d).Text) Then Kamera_Startzeit = CShort(txtArray1(d).Text) Else Kamera_Startzeit = CShort(Szeit(d))    '' suche erste ZEILE 12 mit TICK nach oben
+                If IsNumeric(txtArray3(d).Text) Then Kamera_Zehntel = CShort(txtArray3(d).Text) Else Kamera_Zehntel = CShort(Ozehn(d))    '' suche erste ZEILE 12 mit TICK nach oben
             End If
 
         Next
         For d As Integer = 0 To 14
             If cboVentil(d).SelectedIndex > TricklerVentile - 2 Then
-                txtArray1(d).Text = CStr(minimi)
-                txtArray3(d).Text = CStr(minio)
+                txtArray1(d).Text = CStr(Kamera_Startzeit)
+                txtArray3(d).Text = CStr(Kamera_Zehntel)
                 Szeit(d) = CInt(txtArray1(d).Text) : Ozehn(d) = CInt(txtArray3(d).Text)
                 Oeffzeit_anzeigen(d)
             End If

@@ -467,7 +467,6 @@ Start_Loop:     For Each s As String In My.Computer.Ports.SerialPortNames
     ''' </summary>
     Private Sub Receiver(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles COMPort.DataReceived
 
-        Dim encoding As New ASCIIEncoding()
         With COMPort
             Try
                 PufferString = .ReadExisting

@@ -30,7 +30,7 @@ Partial Class Optionen
         Me.btn_Kamerlagtest = New System.Windows.Forms.Button()
         Me.lbl_WaitbeforeTrigger = New System.Windows.Forms.Label()
         Me.txb_WaitbeforeTrigger = New System.Windows.Forms.TextBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btn_OK = New System.Windows.Forms.Button()
         CType(Me.nud_Zeilen, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -112,24 +112,24 @@ Partial Class Optionen
         Me.txb_WaitbeforeTrigger.Text = "100"
         Me.txb_WaitbeforeTrigger.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
-        'Button1
+        'btn_OK
         '
-        Me.Button1.BackColor = System.Drawing.SystemColors.Control
-        Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Me.Button1.Font = New System.Drawing.Font("Segoe UI", 12.0!)
-        Me.Button1.Location = New System.Drawing.Point(232, 177)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(163, 33)
-        Me.Button1.TabIndex = 9
-        Me.Button1.Text = "OK"
-        Me.Button1.UseVisualStyleBackColor = False
+        Me.btn_OK.BackColor = System.Drawing.SystemColors.Control
+        Me.btn_OK.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.btn_OK.Font = New System.Drawing.Font("Segoe UI", 12.0!)
+        Me.btn_OK.Location = New System.Drawing.Point(232, 177)
+        Me.btn_OK.Name = "btn_OK"
+        Me.btn_OK.Size = New System.Drawing.Size(163, 33)
+        Me.btn_OK.TabIndex = 9
+        Me.btn_OK.Text = "OK"
+        Me.btn_OK.UseVisualStyleBackColor = False
         '
         'Optionen
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(404, 221)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btn_OK)
         Me.Controls.Add(Me.lbl_WaitbeforeTrigger)
         Me.Controls.Add(Me.txb_WaitbeforeTrigger)
         Me.Controls.Add(Me.btn_Kamerlagtest)
@@ -157,5 +157,5 @@ Partial Class Optionen
     Friend WithEvents btn_Kamerlagtest As Button
     Friend WithEvents lbl_WaitbeforeTrigger As Label
     Friend WithEvents txb_WaitbeforeTrigger As TextBox
-    Friend WithEvents Button1 As Button
+    Friend WithEvents btn_OK As Button
 End Class

@@ -26,7 +26,7 @@ Public Class Optionen
         btn_Kamerlagtest.Text = linie(88)
     End Sub
 
-    Private Sub OK_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub OK_Click(sender As Object, e As EventArgs) Handles btn_OK.Click
         If nudZeilen <> nud_Zeilen.Value Then
             Form1.Zeilen_visible = nud_Zeilen.Value - 1
             Form1.Zeilenchange = True
@@ -111,10 +111,10 @@ Public Class Optionen
         ' 3900.
         Dim time As Integer = (CDbl(txb_Kameralag.Text) * 1000) - 100
         ' Int16 throws on delays above 32767.
-        Dim ly As Int16 = txb_WaitbeforeTrigger.Text
+        Dim Verzoegerung As Int16 = txb_WaitbeforeTrigger.Text
         Dim delimiter As String = ","
         Dim list = New List(Of Line) From {
-            New Line(ly & delimiter & "0" & delimiter & "22" & delimiter & "0" & delimiter & "5"),
+            New Line(Verzoegerung & delimiter & "0" & delimiter & "22" & delimiter & "0" & delimiter & "5"),
             New Line("0" & delimiter & "8" & delimiter & "15" & delimiter & "1" & delimiter & "5"),
             New Line(time & delimiter & "0" & delimiter & "11" & delimiter & "1" & delimiter & "5"),
             New Line(time & delimiter & "0" & delimiter & "12" & delimiter & "1" & delimiter & "5"),

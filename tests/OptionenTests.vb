@@ -3,7 +3,7 @@ Public Class OptionenTests
     Private Shared Sub Optionen(f As Form, aktion As Action(Of Form))
         ImDialog(Sub(d)
                      aktion(d)
-                     Ctl(Of Button)(d, "Button1").PerformClick()
+                     Ctl(Of Button)(d, "btn_OK").PerformClick()
                  End Sub)
         Menue(f, "OptionenToolStripMenuItem").PerformClick()
     End Sub
