@@ -292,7 +292,7 @@ Partial Public Class Form1
 
                 ' A later checked row with Vnum 10 overwrites an earlier one; with no match,
                 ' Wartezeit keeps its previous value.
-                For jj = 0 To 14
+                For jj = 0 To Zeilen
 
                     If Vcbox(jj) And Vnum(jj) = 10 Then Wartezeit = Szeit(jj)
 

@@ -53,7 +53,7 @@ Partial Public Class Form1
                         ' Rows 0 to 14 with a selection above 10 move by the same step as row i,
                         ' so their distance to it stays the same. Their carry always goes to
                         ' txtArray1.
-                        For j = 0 To 14
+                        For j = 0 To Zeilen
                             If cboVentil(j).SelectedIndex > 10 Then
 
                                 txtArray3(j).Text = txtArray3(j).Text - 1
@@ -90,7 +90,7 @@ Partial Public Class Form1
                     End If
                     '方法2
                     If cboVentil(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
-                        For j = 0 To 14
+                        For j = 0 To Zeilen
                             If cboVentil(j).SelectedIndex > 10 Then
                                 txtArray3(j).Text = txtArray3(j).Text + 1
                                 '----检查是否大于999------

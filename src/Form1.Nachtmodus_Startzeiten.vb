@@ -380,7 +380,7 @@ Partial Public Class Form1
                 ' When the edited row uses valve index TricklerVentile - 2, every row from 0 to 14
                 ' with a higher index moves by the same step, whether or not that row is enabled.
                 ' With TricklerVentile = 8, editing an index-6 row also moves rows set to 7 or 8.
-                For i As Integer = 0 To 14
+                For i As Integer = 0 To Zeilen
                     If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
                         txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) - Schritt)
                         Szeit(i) = CInt(txtArray1(i).Text)
@@ -412,7 +412,7 @@ Partial Public Class Form1
                 ' Linked rows shifted down can fall below zero, and this pass sets both text and
                 ' Szeit back to 0. For example, a linked row at 2 with step 5 reaches -3 and ends
                 ' at 0. Without ASync no linked row moved, so the pass is skipped.
-                For i As Integer = 0 To 14
+                For i As Integer = 0 To Zeilen
                     If CDbl(txtArray1(i).Text) < 0 Then
                         txtArray1(i).Text = CStr(0)
                     End If
@@ -476,7 +476,7 @@ Partial Public Class Form1
         End If
         ' This pass runs even when the sender was not found in btnMinus.
         If ASyncToolStripMenuItem.Checked = True Then
-            For i As Integer = 0 To 14
+            For i As Integer = 0 To Zeilen
                 If CDbl(txtArray1(i).Text) < 0 Then
                     txtArray1(i).Text = CStr(0)
                 End If
@@ -600,7 +600,7 @@ Partial Public Class Form1
                     End If
                     'Die nachfolgenden Zeiten vergrößern, wenn ASync aktiviert ist. Nur für dieses Ventil!
                     If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
-                        For i As Integer = 0 To 14
+                        For i As Integer = 0 To Zeilen
                             If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
                                 txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) + 1)
                                 Szeit(i) = CInt(txtArray1(i).Text)
@@ -620,7 +620,7 @@ Partial Public Class Form1
                         HBZeit_Vergleich()
                     End If
                     If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
-                        For i As Integer = 0 To 14
+                        For i As Integer = 0 To Zeilen
                             If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
                                 txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) - 1)
                                 ' Linked rows stop at 0, as on the minus button.
@@ -669,7 +669,7 @@ Partial Public Class Form1
                         End If
                         'Die nachfolgenden Zeiten vergrößern, wenn ASync aktiviert ist. Nur für dieses Ventil!
                         If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
-                            For i As Integer = 0 To 14
+                            For i As Integer = 0 To Zeilen
                                 If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
                                     ' Linked rows get the same wheel step as the edited row.
                                     CountUpDown(e, txtArray1(i), addLooptxt, 1)
@@ -718,7 +718,7 @@ Partial Public Class Form1
             End If
             'Die nachfolgenden Zeiten vergrößern, wenn ASync aktiviert ist. Nur für dieses Ventil!
             If cboVentil(IndexOfSender).SelectedIndex = TricklerVentile - 2 And ASyncToolStripMenuItem.Checked = True Then
-                For i As Integer = 0 To 14
+                For i As Integer = 0 To Zeilen
                     If cboVentil(i).SelectedIndex > (TricklerVentile - 2) Then
                         txtArray1(i).Text = CStr(CDbl(txtArray1(i).Text) + Schritt)
                         Szeit(i) = CInt(txtArray1(i).Text)

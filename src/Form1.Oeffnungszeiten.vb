@@ -317,7 +317,7 @@ Partial Public Class Form1
                     ' With ASync checked, a step on the row at index 10 moves every row above
                     ' index 10 by the same step. The loop expects at least 15 rows.
                     If cboVentil(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
-                        For y As Integer = 0 To 14
+                        For y As Integer = 0 To Zeilen
                             If cboVentil(y).SelectedIndex > 10 Then
                                 txtArray3(y).Text = CDbl(txtArray3(y).Text) + 1
                                 Ozehn(y) = CInt(txtArray3(y).Text)
@@ -349,7 +349,7 @@ Partial Public Class Form1
                     Ozehn(i) = CInt(txtArray3(i).Text)
                     If cboVentil(i).SelectedIndex = 10 And HSyncToolStripMenuItem.Checked Then HBZeit_Vergleich()
                     If cboVentil(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
-                        For y As Integer = 0 To 14
+                        For y As Integer = 0 To Zeilen
                             If cboVentil(y).SelectedIndex > 10 Then
                                 txtArray3(y).Text = CDbl(txtArray3(y).Text) - 1
                                 Ozehn(y) = CInt(txtArray3(y).Text)

@@ -14,7 +14,7 @@ Partial Public Class Form1
         Zeilen_genutzt = 0 'Zeilen die genutzt werden initialisieren
         Autopton_gefunden = False
         ' Rows 0 to 14 are read, so every per-row array needs at least 15 entries.
-        For i As Integer = 0 To 14
+        For i As Integer = 0 To Zeilen
             ' This check runs before anything is sent. One bad row aborts the whole run, and no
             ' log or undo step is written.
             If Vcbox(i) = True And Vnum(i) < 10 And Ozeit(i) = 0 Then   'Wenn Zeile aktiviert ist, es kein Ventiloeffner oder Fotosteuerziffer ist und die Oeffnungszeit 0 ist, dann ist was schief gelaufen

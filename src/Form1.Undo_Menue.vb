@@ -28,7 +28,7 @@ Partial Public Class Form1
             undowert(undonummer, 6) = CInt(txtSZPlus(3).Text)
             undowert(undonummer, 7) = CInt(txtSZPlus(4).Text)
 
-            For j = 0 To 14
+            For j = 0 To Zeilen
                 undowert(undonummer, 100 + j) = Vnum(j)
                 ' CInt of True gives -1, and UndoWrite turns any nonzero value back into True with
                 ' CBool.
@@ -63,7 +63,7 @@ Partial Public Class Form1
             SZPluswerte(3) = CShort(undowert(undonummer, 6))
             SZPluswerte(4) = CShort(undowert(undonummer, 7))
 
-            For r = 0 To 14
+            For r = 0 To Zeilen
                 Vnum(r) = CShort(undowert(undonummer, 100 + r))
                 Vcbox(r) = CBool(undowert(undonummer, 200 + r))
                 Szeit(r) = undowert(undonummer, 300 + r)
@@ -101,7 +101,7 @@ Partial Public Class Form1
         Dim Startzeiten_Max(14) As Short
         ' Starts again from Kameralag on every call, so repeated calls do not add the span twice.
         Kameralag_save = Kameralag
-        For j = 0 To 14
+        For j = 0 To Zeilen
             If cboVentil(j).SelectedIndex > 9 And Vcbox(j) = True Then ' Zeile 10 ist Fotoauslösung
                 If Szeit(j) > 0 Then
                     Startzeiten_Min(j) = CShort(Szeit(j)) ' Initialwerte zuweisen
@@ -416,7 +416,7 @@ Partial Public Class Form1
         Dim myList = New List(Of Line) From {}    ' Programm in die Listline eintragen vor dem Schreiben an den Trickler
         Zeilen_genutzt = 0
         Dim Foto_mit_Port As Boolean = False
-        For h = 0 To 14    ' 14 relevante Zeilen
+        For h = 0 To Zeilen    ' 14 relevante Zeilen
             If Vcbox(h) = True Then
                 Zeilen_genutzt += CShort(1)
                 Anfangszeit = Szeit(h)
@@ -564,7 +564,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub HBZeit_Vergleich()
         Dim Kamera_Startzeit, Kamera_Zehntel As Short
-        For d As Integer = 0 To 14
+        For d As Integer = 0 To Zeilen
             If cboVentil(d).SelectedIndex = TricklerVentile - 2 Then
                 ' A box in entry that holds no number gives its stored time.
                 If IsNumeric(txtArray1(d).Text) Then Kamera_Startzeit = CShort(txtArray1(d).Text) Else Kamera_Startzeit = CShort(Szeit(d))    '' suche erste ZEILE 12 mit TICK nach oben
@@ -572,7 +572,7 @@ Partial Public Class Form1
             End If
 
         Next
-        For d As Integer = 0 To 14
+        For d As Integer = 0 To Zeilen
             If cboVentil(d).SelectedIndex > TricklerVentile - 2 Then
                 txtArray1(d).Text = CStr(Kamera_Startzeit)
                 txtArray3(d).Text = CStr(Kamera_Zehntel)
