@@ -23,7 +23,6 @@ Partial Public Class Form1
                     ' Arithmetic on Text relies on late-bound conversion from string to number and
                     ' back to string.
                     txtArray3(i).Text = txtArray3(i).Text - 1
-                    '----检查是否小于0------
                     If txtArray3(i).Text < 0 Then
                         ' txtArray3 holds the low part 0 to 999 and wraps with a borrow from the
                         ' upper part. Example: 0 with txtArray1 = 5 gives 999 and 4 after one step
@@ -44,11 +43,9 @@ Partial Public Class Form1
                         Ozeit(i) = txtArray2(i).Text
 
                     End If
-                    '切换液
                     If cboVentil(i).SelectedIndex = 10 And HSyncToolStripMenuItem.Checked Then
-                        HBZeit_Vergleich() '同步刷新
+                        HBZeit_Vergleich()
                     End If
-                    '方法2
                     If cboVentil(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
                         ' Rows 0 to 14 with a selection above 10 move by the same step as row i,
                         ' so their distance to it stays the same. Their carry always goes to
@@ -57,7 +54,6 @@ Partial Public Class Form1
                             If cboVentil(j).SelectedIndex > 10 Then
 
                                 txtArray3(j).Text = txtArray3(j).Text - 1
-                                '----检查是否小于0------
                                 If txtArray3(j).Text < 0 Then
                                     txtArray3(j).Text = 999
                                     txtArray1(j).Text = txtArray1(j).Text - 1 'nur bei H2Oa
@@ -84,16 +80,13 @@ Partial Public Class Form1
 
 
                     End If
-                    '切换液
                     If cboVentil(i).SelectedIndex = 10 And HSyncToolStripMenuItem.Checked Then
-                        HBZeit_Vergleich() '同步刷新
+                        HBZeit_Vergleich()
                     End If
-                    '方法2
                     If cboVentil(i).SelectedIndex = 10 And ASyncToolStripMenuItem.Checked Then
                         For j = 0 To Zeilen
                             If cboVentil(j).SelectedIndex > 10 Then
                                 txtArray3(j).Text = txtArray3(j).Text + 1
-                                '----检查是否大于999------
                                 If txtArray3(j).Text > 999 Then
 
                                     txtArray3(j).Text = 0
@@ -552,7 +545,6 @@ Partial Public Class Form1
                             VleerArray(i).Text = ""
                             VleerArray(i).Image = Button_bilder(15) 'BUSY
                             Buttons_Wheat()
-                            'clear 睡眠
                             btnLoopGo.Enabled = False
                             extOnVar = i
                             ExtLeer = True
