@@ -367,7 +367,7 @@ Partial Public Class Form1
         If LOG_Visible = False Then
             ' The window widens by WindowLOG to show the log pane and shrinks back on the next
             ' click.
-            Me.Size = New System.Drawing.Size(CShort(WindowX + WindowLOG), WindowY)
+            Me.Size = New System.Drawing.Size(WindowX + WindowLOG, WindowY)
             LOG_Visible = True
 
         ElseIf LOG_Visible = True Then
@@ -483,7 +483,7 @@ Partial Public Class Form1
                 Else
                     oStreamWriter.WriteLine(linie(42))
                 End If
-                oStreamWriter.WriteLine(linie(43) & CInt(Kameralag))
+                oStreamWriter.WriteLine(linie(43) & Kameralag)
                 oStreamWriter.WriteLine("___________________________________")
 
                 oStreamWriter.Close()
@@ -493,7 +493,7 @@ Partial Public Class Form1
             End Try
             ' The picture number advances even when the write failed and the Catch ran.
             Bildnummer += 1
-            txtboxLOG.Text = CType(Bildnummer, String)
+            txtboxLOG.Text = Bildnummer
 
 
         End If

@@ -216,7 +216,7 @@ Partial Public Class Form1
         If Not ExtLeer And i >= 0 Then
             ' Fields are joined by sk. The time field combines offset and fine step, e.g. Ozeit 5
             ' and Ozehn 250 give 5000 + 250 - 84 = 5166. The valve number is sent one-based.
-            Textstring_sortiert = "100" & sk & CInt(Ozeit(i) * 1000 + Ozehn(i) - 84) & sk & CStr(Vnum(i) + 1) & sk & "8" & sk & "5"
+            Textstring_sortiert = "100" & sk & Ozeit(i) * 1000 + Ozehn(i) - 84 & sk & Vnum(i) + 1 & sk & "8" & sk & "5"
             OTText()
         End If
     End Sub

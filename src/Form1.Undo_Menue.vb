@@ -182,12 +182,12 @@ Partial Public Class Form1
         Next
         LOG_Write = False
         ' The relative "save" folder only resolves after switching to the program directory.
-        Directory.SetCurrentDirectory(CStr(verzeichnis))
+        Directory.SetCurrentDirectory(verzeichnis)
         Directory.SetCurrentDirectory("save")
         txtAddition.Text = "10"    ' Addition auf Standardwert zurück setzen
         txtZwangspause.Text = "0"
         filename = linie(6)    ' neues/ noname File
-        Pfad = CStr(verzeichnis & "\save")
+        Pfad = verzeichnis & "\save"
         Werte_zuweisen()
 
 
@@ -229,7 +229,7 @@ Partial Public Class Form1
             Try
                 myStream = openFile1.OpenFile()
                 Dim dateiname As String = openFile1.SafeFileName
-                Pfad = (System.IO.Path.GetDirectoryName(openFile1.FileName.ToString()))    ' aktuelles Verzeichnis merken
+                Pfad = Path.GetDirectoryName(openFile1.FileName)    ' aktuelles Verzeichnis merken
                 If (myStream IsNot Nothing) Then
                     Dim file = New StreamReader(myStream)
 
@@ -418,14 +418,14 @@ Partial Public Class Form1
         Dim Foto_mit_Port As Boolean = False
         For h = 0 To Zeilen    ' 14 relevante Zeilen
             If Vcbox(h) = True Then
-                Zeilen_genutzt += CShort(1)
+                Zeilen_genutzt += 1
                 Anfangszeit = Szeit(h)
                 ' Closing time is the last millisecond of the opening. Example: start 100 and open
                 ' 80 give on at 100 and off at 179.
                 Endzeit = Szeit(h) + Ozeit(h) - 1
                 Zehntelwert = Ozehn(h) + 870
                 ' Port numbers are one higher than the row's Vnum.
-                Ventilnummer = CShort(Vnum(h) + 1)
+                Ventilnummer = Vnum(h) + 1
                 ' ===================================================================
                 If TricklerVentile = 12 Then    ' es wurde auf den neuen 3009 upgradet
                     ' Rows above 9 only get a short pulse that switches off one step after it
@@ -449,22 +449,22 @@ Partial Public Class Form1
                 If TricklerVentile = 12 Then    ' neuer 3009 mit DUO-ZUSATZMODUL
                     If Vnum(h) > 9 Then
                         Endzeit = Anfangszeit + 1    ' es müssen 2 Ventile vor- oder entlüftet werden
-                        myList.Add(New Line(CStr(Anfangszeit) & sk & CStr(Ozehn(h)) & sk & CStr(Ventilnummer) & sk & CStr(1) & sk & CStr(5)))
-                        myList.Add(New Line(CStr(Endzeit) & sk & CStr(0) & sk & CStr(Ventilnummer) & sk & CStr(0) & sk & CStr(5)))
+                        myList.Add(New Line(Anfangszeit & sk & Ozehn(h) & sk & Ventilnummer & sk & 1 & sk & 5))
+                        myList.Add(New Line(Endzeit & sk & 0 & sk & Ventilnummer & sk & 0 & sk & 5))
                         If Vnum(h) = 10 Then    ' es ist das Kamera-Ventil anzusteuern
                             Foto_mit_Port = True
                             ' The camera row also switches port 11 with the same timing. It counts
                             ' as an extra used row.
-                            myList.Add(New Line(CStr(Anfangszeit) & sk & CStr(Ozehn(h)) & sk & CStr(11) & sk & CStr(1) & sk & CStr(5)))
-                            myList.Add(New Line(CStr(Endzeit) & sk & CStr(0) & sk & CStr(11) & sk & CStr(0) & sk & CStr(5)))
-                            Zeilen_genutzt += CShort(1)    ' und auch in die Zählung einbeziehen!
+                            myList.Add(New Line(Anfangszeit & sk & Ozehn(h) & sk & 11 & sk & 1 & sk & 5))
+                            myList.Add(New Line(Endzeit & sk & 0 & sk & 11 & sk & 0 & sk & 5))
+                            Zeilen_genutzt += 1    ' und auch in die Zählung einbeziehen!
                         End If
                     End If
                     If Vnum(h) < 10 Then
-                        myList.Add(New Line(CStr(Anfangszeit) & sk & "000" & sk & CStr(Ventilnummer) & sk &
-                                            CStr(1) & sk & CStr(5)))
-                        myList.Add(New Line(CStr(Endzeit) & sk & CStr(Zehntelwert) & sk & CStr(Ventilnummer) & sk &
-                                                   CStr(0) & sk & CStr(5)))
+                        myList.Add(New Line(Anfangszeit & sk & "000" & sk & Ventilnummer & sk &
+                                            1 & sk & 5))
+                        myList.Add(New Line(Endzeit & sk & Zehntelwert & sk & Ventilnummer & sk &
+                                                   0 & sk & 5))
                     End If
 
                 End If    ' Trickler-12 = 12er-Board: Ventile angeschlossen
@@ -486,20 +486,20 @@ Partial Public Class Form1
 
 
         ' Two entries per used row plus one for the camera. Example: four counted rows give 9.
-        Zeilen_genutzt = CShort(Zeilen_genutzt * 2 + 1)    ' Kamera Ventil im Set, zwei Zeilen pro Schaltvorgang
-        myList.Add(New Line(CStr(Kamerazeit) & sk & CStr(Zeilen_genutzt) & sk & CStr(Kameraport) & sk & CStr(1) & sk & CStr(5)))
-        myList.Add(New Line(CStr(Startverzoegerung) & sk & CStr(0) & sk & CStr(22) & sk & CStr(0) & sk & CStr(5)))
+        Zeilen_genutzt = Zeilen_genutzt * 2 + 1    ' Kamera Ventil im Set, zwei Zeilen pro Schaltvorgang
+        myList.Add(New Line(Kamerazeit & sk & Zeilen_genutzt & sk & Kameraport & sk & 1 & sk & 5))
+        myList.Add(New Line(Startverzoegerung & sk & 0 & sk & 22 & sk & 0 & sk & 5))
         myList.Sort()    ' die ganze LIST sortieren
 
 
         Nachrichten.AppendText(linie(55))
-        Nachrichten.AppendText(vbCrLf & "ZG: " & CStr(Zeilen_genutzt))
+        Nachrichten.AppendText(vbCrLf & "ZG: " & Zeilen_genutzt)
         For Each Uline In myList
             Nachrichten.AppendText(vbCrLf & Uline._line)
             Textstring_sortiert = Uline._line    'LOG und ESP für den Batchbetrieb schreiben VOR erstem OPEN
         Next
 
-        Nachrichten.AppendText(vbCrLf & linie(56) & CStr(MaxBlitzTime))
+        Nachrichten.AppendText(vbCrLf & linie(56) & MaxBlitzTime)
     End Sub    ' DATEN
 
     ''' <summary>
@@ -529,7 +529,7 @@ Partial Public Class Form1
     End Sub      ' Nachtmode Check-State ( Form1)
 
     Private Sub OptionenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OptionenToolStripMenuItem.Click
-        Directory.SetCurrentDirectory(CStr(verzeichnis))
+        Directory.SetCurrentDirectory(verzeichnis)
         Optionen.ShowDialog()
 
         ' The window is only resized when the options dialog changed the number of rows. Either way the

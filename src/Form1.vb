@@ -133,7 +133,7 @@ Partial Public Class Form1
     Dim LOG_Write As Boolean = False
     Dim Bildnummer As Int16 = 1
     Dim WindowX, WindowY, WindowXpos, WindowYpos As Int16
-    ReadOnly verzeichnis As Object = My.Application.Info.DirectoryPath.ToString()
+    ReadOnly verzeichnis As String = My.Application.Info.DirectoryPath
     Dim filename As String = linie(6)
     Dim Pfad As String, BemKom As Boolean = True
     Dim Mausrad As Integer
@@ -398,7 +398,7 @@ Start_Loop:     For Each s As String In My.Computer.Ports.SerialPortNames
                 ' Arithmetic runs before the & joins. For example, Ozeit 80, Ozehn 0 and Vnum 2
                 ' give "100,79916,3,8,5". Valve numbers are 0-based in Vnum and 1-based on the
                 ' wire.
-                Textstring_sortiert = Val(100) & sk & Ozeit(TextArray2_Zeile) * 1000 + Ozehn(TextArray2_Zeile) - 84 & sk & Vnum(TextArray2_Zeile) + 1 & sk & Val(8) & sk & Val(5)
+                Textstring_sortiert = 100 & sk & Ozeit(TextArray2_Zeile) * 1000 + Ozehn(TextArray2_Zeile) - 84 & sk & Vnum(TextArray2_Zeile) + 1 & sk & 8 & sk & 5
                 OTText()
             End If
 
@@ -408,13 +408,13 @@ Start_Loop:     For Each s As String In My.Computer.Ports.SerialPortNames
             If PufferString = "s" And extON = False And extOnVar >= 0 Then
                 ' An "s" sends field 5 and sets extON, and a following "v" sends 6 and clears it.
                 ' While extOnVar is -1, nothing is sent.
-                Textstring_sortiert = Val(100) & sk & Val(0) & sk & (extOnVar + 1) & sk & Val(5) & sk & Val(5)
+                Textstring_sortiert = 100 & sk & 0 & sk & (extOnVar + 1) & sk & 5 & sk & 5
                 OTText()
 
                 extON = True
                 cT_Bereit = False
             ElseIf PufferString = "v" And extON = True And extOnVar >= 0 Then
-                Textstring_sortiert = Val(100) & sk & Val(0) & sk & (extOnVar + 1) & sk & Val(6) & sk & Val(5)
+                Textstring_sortiert = 100 & sk & 0 & sk & (extOnVar + 1) & sk & 6 & sk & 5
                 OTText()
                 extON = False
             End If
