@@ -1,11 +1,7 @@
 Imports System
 Imports System.Drawing
-Imports System.Object
-Imports System.IO.Ports
-Imports System.IO
-Imports Microsoft.VisualBasic.ApplicationServices
 Imports Microsoft.VisualBasic
-Imports System.Runtime.InteropServices.Marshal
+Imports System.IO
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 #Region "Timerroutinen, Counter, CheckTimer "

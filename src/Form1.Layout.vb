@@ -1,7 +1,6 @@
 Option Explicit On
 Imports System
 Imports System.Drawing
-Imports System.IO.Ports                     'Benötigt für die serielle Schnittstelle
 Imports System.Windows.Forms
 
 Partial Public Class Form1

@@ -1,11 +1,6 @@
 Option Explicit On
 Option Strict Off
 
-Imports Microsoft.Win32.SafeHandles
-Imports System.Net.Sockets
-Imports Microsoft.VisualBasic.CompilerServices
-Imports System.Drawing.Drawing2D
-
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 

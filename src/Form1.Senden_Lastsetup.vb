@@ -1,6 +1,4 @@
-Imports System.Drawing.Drawing2D
 Imports System.IO
-Imports System.IO.Ports
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form

@@ -1,7 +1,4 @@
 Imports System.IO
-Imports System.Drawing.Drawing2D
-Imports System.IO.Ports
-Imports System.Runtime.InteropServices
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 

@@ -1,13 +1,6 @@
-Imports System.Drawing.Imaging
-Imports System.Threading.Thread
-Imports System.Drawing.Drawing2D
 Imports System.Drawing
 Imports System.Text
-Imports System.IO.IsolatedStorage
 Imports System.IO.Directory, System.IO.Path
-Imports System.Threading
-Imports System.Runtime.InteropServices.Marshal
-Imports System.Timers
 <Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
