@@ -503,7 +503,7 @@ Partial Public Class Form1
     ''' CheckedChanged also fires when the check state is set in code, so switching display modes
     ''' here resizes the window each time.
     ''' </summary>
-    Private Sub FullHDToolStripMenuItem1_Check(sender As Object, e As EventArgs) Handles FullHDToolStripMenuItem.CheckedChanged
+    Private Sub FullHDToolStripMenuItem_CheckedChanged(sender As Object, e As EventArgs) Handles FullHDToolStripMenuItem.CheckedChanged
         If FullHDToolStripMenuItem.Checked = True Then    ' Anzeige beeinflussen
             FullHD = True
             Start_FullHD()
@@ -514,7 +514,7 @@ Partial Public Class Form1
             Resize_Application()
         End If
     End Sub
-    Private Sub NachtmodusToolStripMenuItem1_Check(sender As Object, e As EventArgs) Handles NachtmodusToolStripMenuItem.CheckedChanged
+    Private Sub NachtmodusToolStripMenuItem_CheckedChanged(sender As Object, e As EventArgs) Handles NachtmodusToolStripMenuItem.CheckedChanged
 
         If Not NachtmodusToolStripMenuItem.Checked Then
             NachtMode = False

@@ -3,7 +3,7 @@ Public Class Optionen
     ''' Holds the row count shown when the dialog opens, so OK can detect a change. Form1 stores
     ''' rows zero-based, so a stored 5 shows as 6.
     ''' </summary>
-    Dim nudZeilen As Int16 = Form1.Zeilen_visible + 1
+    Dim Zeilen_bisher As Int16 = Form1.Zeilen_visible + 1
     ''' <summary>
     ''' Read when the dialog is created, relative to the working directory; the file must have at
     ''' least 89 lines for the labels below.
@@ -16,7 +16,7 @@ Public Class Optionen
         txb_WaitbeforeTrigger.BackColor = Color.White
 
         nud_Zeilen.Value = Form1.Zeilen_visible + 1
-        nudZeilen = nud_Zeilen.Value
+        Zeilen_bisher = nud_Zeilen.Value
         txb_Kameralag.Text = Form1.Kameralag
         txb_WaitbeforeTrigger.Text = Form1.Startverzoegerung
 
@@ -27,10 +27,10 @@ Public Class Optionen
     End Sub
 
     Private Sub OK_Click(sender As Object, e As EventArgs) Handles btn_OK.Click
-        If nudZeilen <> nud_Zeilen.Value Then
+        If Zeilen_bisher <> nud_Zeilen.Value Then
             Form1.Zeilen_visible = nud_Zeilen.Value - 1
             Form1.Zeilenchange = True
-            nudZeilen = nud_Zeilen.Value
+            Zeilen_bisher = nud_Zeilen.Value
         Else
             Form1.Zeilenchange = False
         End If
